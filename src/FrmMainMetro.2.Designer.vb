@@ -1,0 +1,54 @@
+Partial Class FrmMainMetro
+    Inherits MetroFramework.Forms.MetroForm
+
+    Friend WithEvents MetroTabControl1 As MetroFramework.Controls.MetroTabControl
+    Friend WithEvents IconButtonClose As FontAwesome.Sharp.IconButton
+    Friend WithEvents IconButtonMinimize As FontAwesome.Sharp.IconButton
+    Friend WithEvents Timer1 As Timer
+    Friend WithEvents FolderBrowserDialog1 As FolderBrowserDialog
+    Friend WithEvents ToolTip1 As ToolTip
+    Friend WithEvents NotifyIcon2 As NotifyIcon
+    Friend WithEvents ContextMenuStrip1 As ContextMenuStrip
+    Friend WithEvents AnzeigenToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents BeendenToolStripMenuItem1 As ToolStripMenuItem
+    Friend WithEvents OpenFileDialog1 As OpenFileDialog
+    Friend WithEvents SaveFileDialog1 As SaveFileDialog
+    Friend WithEvents MenuStrip1 As MenuStrip
+    Friend WithEvents DateiToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents SeriennummerAnfordernToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents SeriennummerEingebenToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents IniDateiLadenToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents SichernToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents LadenToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents UpdateToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ProgrammRegistrierenToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem1 As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem2 As ToolStripMenuItem
+    Friend WithEvents TabPage1 As TabPage
+    Friend WithEvents TabPage2 As TabPage
+    Friend WithEvents TabPage3 As TabPage
+    Friend WithEvents TabPage4 As TabPage
+    Friend WithEvents GroupBox1 As GroupBox
+    Friend WithEvents LabelConnectionStatus As MetroFramework.Controls.MetroLabel
+    Friend WithEvents ButtonSaveDatabaseSettings As MetroFramework.Controls.MetroButton
+    Friend WithEvents IconConnectionStatus As FontAwesome.Sharp.IconPictureBox
+    Friend WithEvents IconSearchDatabaseServer As FontAwesome.Sharp.IconButton
+    Friend WithEvents TextBoxDatabasePasswort As MetroFramework.Controls.MetroTextBox
+    Friend WithEvents LabelDatabasePasswort As MetroFramework.Controls.MetroLabel
+    Friend WithEvents TextBoxDatabaseBenutzerName As MetroFramework.Controls.MetroTextBox
+    Friend WithEvents LabelDatabaseBenutzerName As MetroFramework.Controls.MetroLabel
+    Friend WithEvents ComboLogonType As MetroFramework.Controls.MetroComboBox
+    Friend WithEvents LabelDatabaseName As MetroFramework.Controls.MetroLabel
+    Friend WithEvents TextBoxDatabasePort As MetroFramework.Controls.MetroTextBox
+    Friend WithEvents LabelDatabasePort As MetroFramework.Controls.MetroLabel
+    Friend WithEvents TextBoxDatabaseServer As MetroFramework.Controls.MetroTextBox
+    Friend WithEvents LabelDatabaseServer As MetroFramework.Controls.MetroLabel
+    Friend WithEvents ComboDatabaseTyp As MetroFramework.Controls.MetroComboBox
+    Friend WithEvents LabelDatabaseTyp As MetroFramework.Controls.MetroLabel
+    Friend WithEvents GroupBox2 As GroupBox
+    Friend WithEvents MetroButton1 As MetroFramework.Controls.MetroButton
+    Friend WithEvents IconButton8 As FontAwesome.Sharp.IconButton
+    Friend WithEvents CheckBox5 As MetroFramework.Controls.MetroCheckBox
+    Friend WithEvents CheckBox3 As MetroFramework.Controls.MetroCheckBox
+    Friend WithEvents CheckBox2 As MetroFramework.Controls.MetroCheckBox
+End Class
