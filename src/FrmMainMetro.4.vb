@@ -303,8 +303,8 @@ Partial Public Class FrmMainMetro
         Application.DoEvents()
 
         Try
-            FrmUpdateMetro.ShowDialog()
-            FrmUpdateMetro.Close()
+            FrmUpdate.ShowDialog()
+            FrmUpdate.Close()
         Catch ex As System.Exception
         End Try
 

@@ -78,7 +78,7 @@ Public Class FrmUpdate
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
         If UseUpdateSystem = True Then
 
-            If MyAutoUpdate.Update1Click(CommandLine, FTPURLPath, False) = True Then
+            If MyAutoUpdate.AutoUpdate(CommandLine, FTPURLPath, False) = True Then
                 Me.Dispose()
                 UpdateMyVersion = True
                 Application.Exit()

@@ -19,8 +19,8 @@ Public Module MainModul
 
         secretPhase = "SYRINEX-" & HDDSerial
 
-        If commandLineArgs.Count > 1 Then
-            For i = 1 To commandLineArgs.Count - 1
+        If commandLineArgs.Count > 0 Then
+            For i = 0 To commandLineArgs.Count - 1
                 ' Switches are compared in lower case, and unknown switches are ignored.
                 If LCase(commandLineArgs(i)) = "/disableupdate" Then
                     MyCSMode = True
@@ -201,7 +201,7 @@ Public Module MainModul
                         If FTPUserName <> "" And FTPPasswort <> "" And FTPURLPath <> "" Then
                             If UseUpdateSystem Then
                                 If TestInternetConnection() Then
-                                    If MyAutoUpdate.CheckForNewVersion(CommandLine, FTPURLPath, False) Then
+                                    If MyAutoUpdate.AutoUpdate(CommandLine, FTPURLPath, False) Then
 
                                         UpdateMyVersion = True
                                         FrmSplashScreen.Close()
@@ -220,7 +220,7 @@ Public Module MainModul
                 If MetroDesign Then
                     Application.Run(FrmMainMetro)
                 Else
-                    Application.Run(FrmDataBase)
+                    Application.Run(frmSettings)
                 End If
             Else
                 If MetroDesign Then

@@ -217,7 +217,7 @@ Module MdlMain
         ' True means Send completed without an exception. The reply status is not checked.
         Try
             Dim mySenden As New Ping
-            mySenden.Send("1.1.1.1")
+            mySenden.Send(Get_InI("Settings", "PingAdresse", "1.1.1.1"))
             Return True
         Catch ex As Exception
         End Try
@@ -381,7 +381,7 @@ Module MdlMain
     ''' format "dd.mm.yyyy" gives "31.12.2023".
     ''' </summary>
     Public Function FormatiereDatum(ByVal myValue As String,
-                                    ByVal myFormat As String) As String
+                                    Optional ByVal myFormat As String = "DD.MM.YYYY") As String
         Dim myTag As String = ""
         Dim myMonat As String = ""
         Dim myJahr As String = ""
@@ -648,7 +648,7 @@ Module MdlMain
 
     Public Function Get_InI(ByVal lpAppName As String,
                             ByVal lpKeyName As String,
-                            ByVal LPDefault As String,
+                            Optional ByVal LPDefault As String = "",
                             Optional ByVal NewIniPath As String = "") As String
         Dim DateiInhalt As INIDatei = New INIDatei()
         ' An empty NewIniPath means the main settings file IniFileName.
