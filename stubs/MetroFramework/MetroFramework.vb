@@ -149,11 +149,24 @@ Namespace MetroFramework.Controls
         Public Property UseSelectable As Boolean
     End Class
 
+    ''' <summary>A list view; with OwnerDraw set it draws its header and rows the default way.</summary>
     Public Class MetroListView
         Inherits ListView
         Public Property Style As MetroColorStyle
         Public Property Theme As MetroThemeStyle
         Public Property UseSelectable As Boolean
+        Protected Overrides Sub OnDrawColumnHeader(e As DrawListViewColumnHeaderEventArgs)
+            e.DrawDefault = True
+            MyBase.OnDrawColumnHeader(e)
+        End Sub
+        Protected Overrides Sub OnDrawItem(e As DrawListViewItemEventArgs)
+            e.DrawDefault = True
+            MyBase.OnDrawItem(e)
+        End Sub
+        Protected Overrides Sub OnDrawSubItem(e As DrawListViewSubItemEventArgs)
+            e.DrawDefault = True
+            MyBase.OnDrawSubItem(e)
+        End Sub
     End Class
 
     Public Class MetroProgressBar
