@@ -16,4 +16,31 @@ Public Module Umgebung
         Return Ordner
     End Function
 
+    ''' <summary>Port der Stand-in-Datenbank (stubs/db/start-db.sh), aus BRINEBEX_DB_PORT, sonst 3306.</summary>
+    Public ReadOnly Property DatenbankPort As String
+        Get
+            Return If(Environment.GetEnvironmentVariable("BRINEBEX_DB_PORT"), "3306")
+        End Get
+    End Property
+
+    ''' <summary>Schreibt [Database] so, wie das Speichern im Datenbank-Reiter es für MariaDB tut.</summary>
+    Public Sub DatenbankEinstellungen(Optional Passwort As String = "brinebex")
+        Write_INI("Database", "Server", "127.0.0.1")
+        Write_INI("Database", "Datenbank", "syrinex_wawi_db")
+        Write_INI("Database", "Port", DatenbankPort)
+        Write_INI("Database", "Benutzername", "brinebex")
+        Write_INI("Database", "Passwort", Encrypt(Passwort))
+        Write_INI("Database", "ServerTyp", "1")
+        Write_INI("Database", "Windowsanmeldung", "0")
+    End Sub
+
+    ''' <summary>Lädt Schema und Beispieldaten der Stand-in-Datenbank neu.</summary>
+    Public Sub DatenbankZuruecksetzen()
+        Dim Skript As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "stubs", "db", "start-db.sh"))
+        Using P As Process = Process.Start(New ProcessStartInfo("bash", ControlChars.Quote & Skript & ControlChars.Quote) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            P.StandardOutput.ReadToEnd()
+            P.WaitForExit()
+        End Using
+    End Sub
+
 End Module
