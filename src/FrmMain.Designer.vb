@@ -883,7 +883,7 @@ Partial Class FrmMain
         'StatusStrip1
         '
         Me.StatusStrip1.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.StatusStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripProgressBar1, Me.ToolStripStatusLabel1, Me.ToolStripGesamt, Me.ToolStripStatusLabel3, Me.ToolStripUpdate, Me.ToolStripStatus, Me.ToolStripStatusLabel6, Me.ToolStripRegistercode})
+        Me.StatusStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripProgressBar1, Me.ToolStripStatusLabel1, Me.ToolStripUpdate, Me.ToolStripStatusLabel3, Me.ToolStripGesamt, Me.ToolStripStatus, Me.ToolStripStatusLabel6, Me.ToolStripRegistercode})
         Me.StatusStrip1.Location = New System.Drawing.Point(0, 626)
         Me.StatusStrip1.Name = "StatusStrip1"
         Me.StatusStrip1.Size = New System.Drawing.Size(900, 24)

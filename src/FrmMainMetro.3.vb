@@ -53,6 +53,10 @@ Partial Public Class FrmMainMetro
     ''' </summary>
     Private Sub FrmMainMetro_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         Dim i As Integer
+        ' Mono's Application.Exit raises Closing again for this form. Once the program is ending,
+        ' that second call only lets the form close, without asking or exiting again.
+        Static Beendet As Boolean
+        If Beendet Then Exit Sub
 
         ' With UpdateMyVersion set, the program exits without asking. Otherwise the user must
         ' confirm first.
@@ -79,6 +83,7 @@ Partial Public Class FrmMainMetro
             Next
 
             Me.NotifyIcon2.Visible = False
+            Beendet = True
             Application.Exit()
 
         Else
@@ -107,6 +112,7 @@ Partial Public Class FrmMainMetro
 
                 End Try
 
+                Beendet = True
                 Application.Exit()
 
             Else

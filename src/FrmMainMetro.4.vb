@@ -205,6 +205,7 @@ Partial Public Class FrmMainMetro
                 Get_Database_Settings()
 
                 Set_Connection_Status(True)
+                Load_Extra_Form_Settings()
 
                 MetroMessageBox.Show(Me, "Einstellungen gespeichert", PKtName, MessageBoxButtons.OK, MessageBoxIcon.Question)
 
@@ -305,6 +306,8 @@ Partial Public Class FrmMainMetro
         Try
             FrmUpdate.ShowDialog()
             FrmUpdate.Close()
+            ' Unter Mono beendet Application.Exit im Update-Fenster nur dessen Dialogschleife.
+            If UpdateMyVersion Then Application.Exit()
         Catch ex As System.Exception
         End Try
 

@@ -339,7 +339,9 @@ ErrorHandler:
                 Try
                     If ListView1.Items.Count > 0 Then
 
-                        For Each itm In ListView1.Items
+                        ' The loop walks a copy: processed items are removed from the list below,
+                        ' and Mono's item enumerator would then skip the item after each one.
+                        For Each itm In ListView1.Items.Cast(Of ListViewItem).ToArray()
                             Name = itm.Text
                             Mandant = itm.tag
                             Call ProgressBarValue() 'Refrech ProgressBar
@@ -520,9 +522,9 @@ ErrorHandler:
             If SaveFileDialog1.ShowDialog() = DialogResult.OK Then
                 fDialog = SaveFileDialog1.FileName
                 If fDialog <> "" Then
-                    ' This is an exact string comparison, so the loaded INI can't be chosen as the
-                    ' backup target.
-                    If fDialog = IniFileName Then
+                    ' Both names are compared as full paths (Mono's dialog writes the separator as
+                    ' "/"), so the loaded INI can't be chosen as the backup target.
+                    If Path.GetFullPath(fDialog) = Path.GetFullPath(IniFileName) Then
                         MetroFramework.MetroMessageBox.Show(Me, "Geladene Einstellungen können nicht überschrieben werden", PKtName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     Else
                         ' An existing backup file is deleted first, and if that fails nothing is

@@ -229,7 +229,7 @@ Partial Public Class FrmMainMetro
 
                 If My.Computer.FileSystem.DirectoryExists(TextBox6.Text) Then
 
-                    If myOldInputDir <> myOldInputDir Then
+                    If myOldInputDir <> TextBox6.Text Then
                         If File_Exist(AddBackslash(myOldInputDir, "\") & "SYRINEX-to-DATEV.atd") Then
                             NewInputDir = File_Delete(AddBackslash(myOldInputDir, "\") & "SYRINEX-to-DATEV.atd")
                         End If

@@ -19,13 +19,16 @@ Public Class FrmSerienNummerAnfordernMetro
         FormBorderStyle = FormBorderStyle.FixedDialog
         MaximizeBox = False
         MinimizeBox = False
-        StartPosition = FormStartPosition.CenterParent
+        StartPosition = FormStartPosition.Manual
         Text = "Seriennummer anfordern"
         CancelButton = ButtonSchliessen
     End Sub
 
     Private Sub FrmSerienNummerAnfordernMetro_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         SetMyMetroFormColors(Me, MetroColor, "")
+        ' Über dem Hauptfenster des gewählten Designs zentrieren.
+        Dim Haupt As Form = If(MetroDesign, CType(FrmMainMetro, Form), FrmMain)
+        Me.Location = New Point(CInt((Haupt.Width - Me.Width) / 2 + Haupt.Location.X), CInt((Haupt.Height - Me.Height) / 2 + Haupt.Location.Y))
         TextBoxAngaben.Text = "Programm: " & PKtName & vbCrLf &
                               "Preis: " & ProgrammPreis & vbCrLf &
                               "Rechner-Kennung: " & HDDSerial

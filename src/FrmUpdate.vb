@@ -15,6 +15,7 @@ Public Class FrmUpdate
         Dim tmp As Boolean = TestInternetConnection()
         If tmp = False Then
             Label2.Text = "keine Internetverbindung"
+            Label2.Visible = True
             Exit Sub
         End If
 
@@ -24,7 +25,7 @@ Public Class FrmUpdate
 
             Dim request As System.Net.WebClient = New System.Net.WebClient
             request.Credentials = New System.Net.NetworkCredential(MyLinkdecrypter, MyLinkdecrypterPW)
-            Dim myURL As String = RemotePath & "update.dat"
+            Dim myURL As String = FTPURLPath & "update.dat"
 
             Dim ZeileenText As String = request.DownloadString(myURL)
 
@@ -54,6 +55,7 @@ Public Class FrmUpdate
 
         Catch ex As Exception
             Label2.Text = "Error, Kann Updatedatei nicht finden" & ex.Message
+            Label2.Visible = True
 
         End Try
     End Sub

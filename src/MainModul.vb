@@ -113,7 +113,7 @@ Public Module MainModul
             LogFileName = AddBackslash(MyPath) & "error.txt"
             UpdateLogFileName = AddBackslash(MyPath) & "update.txt"
 
-            DemoLimit = Get_InI("Settings", "DemoLimit", "20")
+            DemoLimit = Get_InI("Settings", "DemoLimit", CStr(DemoLimit))
 
             'Erstellen des Zeitraums zur Aktivierung der Aktivierungsphase
             If Get_InI("Settings", "FirstRun") = "" Then
@@ -179,6 +179,7 @@ Public Module MainModul
                     MsgBox("Es ist ein technischer Fehler aufgetreten, Programm wird beendet", MsgBoxStyle.Critical, PKtName)
                     End
                 End If
+                TCount = Val(Decrypt(HexCode))
             Else
                 HexCode = Decrypt(HexCode)
                 TCount = Val(HexCode)

@@ -1073,7 +1073,7 @@ Module MdlXMLGernator
                             For i = 2 To 0 Step -1
                                 If Steuer_Netto(i) > 0.0 Then
                                     writer.WriteStartElement("tax_line")
-                                    writer.WriteAttributeString("tax", "19.00")
+                                    writer.WriteAttributeString("tax", FormatiereBetrag(SteuerArray(i)))
                                     writer.WriteAttributeString("net_price_line_amount", FormatiereBetrag(Steuer_Netto(i)))
                                     writer.WriteAttributeString("gross_price_line_amount", FormatiereBetrag(Steuer_Brutto(i)))
                                     writer.WriteAttributeString("tax_amount", FormatiereBetrag(Steuer_Tax(i)))

@@ -213,7 +213,7 @@ Module mdlafs
                 Try
                     If ServerTyp = 0 Then
                         strSql = "select * from [Mandant]"
-                        strSql1 = "select Top 1 from [Auftrag]"
+                        strSql1 = "select Top 1 * from [Auftrag]"
                     Else
                         strSql = "select * from `mandant`"
                         strSql1 = "select * from `auftrag` limit 0,1"
@@ -227,7 +227,7 @@ Module mdlafs
                     TargetDataReader1.Close()
                     objCmd1.Dispose()
 
-                    Dim objCmd2 As New Odbc.OdbcCommand(strSql, Connect_Target)
+                    Dim objCmd2 As New Odbc.OdbcCommand(strSql1, Connect_Target)
                     Dim TargetDataReader2 As Odbc.OdbcDataReader = objCmd2.ExecuteReader()
                     If TargetDataReader2.HasRows Then
                         TabCount = TabCount + 1

@@ -9,7 +9,7 @@ RUNNER="$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.conso
 export HOME="$(mktemp -d /tmp/bbx-test-home.XXXXXX)" MONO_IOMAP=all LANG=de_DE.UTF-8
 cd tests/BrineBex.Tests/bin/Debug/net48
 set +e
-xvfb-run -a -s "-screen 0 1280x1024x24" mono "$RUNNER" BrineBex.Tests.dll -parallel none "$@" | tee "$HOME/xunit.log"
+timeout 45m xvfb-run -a -s "-screen 0 1280x1024x24" mono "$RUNNER" BrineBex.Tests.dll -parallel none "$@" | tee "$HOME/xunit.log"
 rc=${PIPESTATUS[0]}
 summe=$(grep -o "Total: [0-9]*, Errors: [0-9]*, Failed: [0-9]*, Skipped: [0-9]*" "$HOME/xunit.log" | tail -1)
 if [ -n "$summe" ]; then

@@ -61,7 +61,7 @@ Public Class StartTests
             Ini.WertSchreiben("Settings", "MetroDesign", "0")
             Ini.WertSchreiben("Settings", "ImportValue", Encrypt("0"))
             Programm.Starte()
-            Assert.True(ProgrammProzess.WarteAufFenster("^SYRINEX-to-DATEV$"), "FrmMain nicht geöffnet")
+            Assert.True(ProgrammProzess.WarteAufFenster("^SYRINEX-to-DATEV \(Trial\)$"), "FrmMain nicht geöffnet")
             Assert.False(Programm.Prozess.HasExited)
         End Using
     End Sub
