@@ -306,8 +306,6 @@ Partial Public Class FrmMainMetro
         Try
             FrmUpdate.ShowDialog()
             FrmUpdate.Close()
-            ' Unter Mono beendet Application.Exit im Update-Fenster nur dessen Dialogschleife.
-            If UpdateMyVersion Then Application.Exit()
         Catch ex As System.Exception
         End Try
 
