@@ -53,13 +53,6 @@ Public Class DatenbankTests
         Return Dialoge.Beantworte(Sub() F.ButtonSaveDatabaseSettings.PerformClick(), DialogResult.OK)
     End Function
 
-    Private Sub Sql(Befehl As String)
-        Using C As New OdbcConnection(StandIn()), Cmd As New OdbcCommand(Befehl, C)
-            C.Open()
-            Cmd.ExecuteNonQuery()
-        End Using
-    End Sub
-
     <Fact>
     Public Sub Speichern_MariaDb_TestetListetMandantenUndSchreibtDatabase()
         F = Oeffne()
@@ -185,7 +178,7 @@ Public Class DatenbankTests
         Assert.False(IsSYRINEXDataBase(StandIn("falsch"), 1))
         Assert.Contains("Access denied", File.ReadAllText(LogFileName))
         Try
-            Sql("DELETE FROM auftrag")
+            DatenbankAbfrage("DELETE FROM auftrag")
             Assert.False(IsSYRINEXDataBase(StandIn(), 1))
         Finally
             Umgebung.DatenbankZuruecksetzen()

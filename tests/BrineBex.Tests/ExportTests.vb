@@ -135,13 +135,6 @@ Public Class ExportTests
         Return F.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray()
     End Function
 
-    Private Shared Function Db(Sql As String) As String
-        Using C As New System.Data.Odbc.OdbcConnection(Get_MyConnectionStrg()), Cmd As New System.Data.Odbc.OdbcCommand(Sql, C)
-            C.Open()
-            Return Convert.ToString(Cmd.ExecuteScalar())
-        End Using
-    End Function
-
     Private Shared Function Werte(Doc As XDocument, Name As XName) As String
         Return String.Join(",", Doc.Descendants(Name).Select(Function(e) e.Value))
     End Function
@@ -184,7 +177,7 @@ Public Class ExportTests
         Assert.Equal("3", F.ToolStripGesamt.Text)
         Assert.Equal("3", Decrypt(Get_InI("Settings", "ImportValue")))
         Assert.Equal(Get_InI("Settings", "ImportValue"), ReadRegistryValue("ImportCode"))
-        Assert.Equal("1001,1002,1003,1006", Db("SELECT GROUP_CONCAT(Auftrag ORDER BY Auftrag) FROM auftrag WHERE Fibu_Forderung=1"))
+        Assert.Equal("1001,1002,1003,1006", DatenbankAbfrage("SELECT GROUP_CONCAT(Auftrag ORDER BY Auftrag) FROM auftrag WHERE Fibu_Forderung=1"))
         ' Ablage 0 lässt die PDF liegen.
         Assert.Equal(4, Directory.GetFiles(Quelle).Length)
     End Sub
@@ -204,7 +197,7 @@ Public Class ExportTests
         Assert.Equal(Vorher, File.ReadAllBytes(Path.Combine(Ziel, "Rechnung240001.zip")))
         Assert.Equal("0", F.ToolStripUpdate.Text)
         Assert.Equal("2", Decrypt(Get_InI("Settings", "ImportValue")))
-        Assert.Equal("1006", Db("SELECT GROUP_CONCAT(Auftrag) FROM auftrag WHERE Fibu_Forderung=1"))
+        Assert.Equal("1006", DatenbankAbfrage("SELECT GROUP_CONCAT(Auftrag) FROM auftrag WHERE Fibu_Forderung=1"))
     End Sub
 
     ' ---- Job 2: Start, Variante 1 (Quell Verzeichnisse durchsuchen) ----
@@ -228,7 +221,7 @@ Public Class ExportTests
         Assert.Equal("5", F.ToolStripUpdate.Text)
         Assert.Equal("5", F.ToolStripGesamt.Text)
         Assert.Equal("5", Decrypt(ReadRegistryValue("ImportCode")))
-        Assert.Equal("1001,1002,1006,2001,2002", Db("SELECT GROUP_CONCAT(Auftrag ORDER BY Auftrag) FROM auftrag WHERE Fibu_Forderung=1"))
+        Assert.Equal("1001,1002,1006,2001,2002", DatenbankAbfrage("SELECT GROUP_CONCAT(Auftrag ORDER BY Auftrag) FROM auftrag WHERE Fibu_Forderung=1"))
     End Sub
 
     ' ---- Job 3: Trial-Grenze ----
@@ -318,7 +311,7 @@ Public Class ExportTests
         Assert.Equal("47.10", Xml(Z("Demo_Rechnung240002.xml")).Descendants(Ledger + "consolidate").Single().Attribute("consolidatedAmount").Value)
         Assert.Equal("0", F.ToolStripGesamt.Text)
         Assert.Equal("0", Decrypt(Get_InI("Settings", "ImportValue")))
-        Assert.Equal("1006", Db("SELECT GROUP_CONCAT(Auftrag) FROM auftrag WHERE Fibu_Forderung=1"))
+        Assert.Equal("1006", DatenbankAbfrage("SELECT GROUP_CONCAT(Auftrag) FROM auftrag WHERE Fibu_Forderung=1"))
     End Sub
 
     ''' <summary>Richtet das Programm in Programm.Home ein (Ini wie oben) und klickt nach dem Start auf Start und Ja.</summary>
@@ -373,7 +366,7 @@ Public Class ExportTests
             Werte.Root.Elements("value").Single(Function(v) v.Attribute("name").Value = "ImportCode").Value = Encrypt(CStr(TrialMax - 1))
             Werte.Save(Registry)
             Array.ForEach(Directory.GetFiles(Ziel), AddressOf File.Delete)
-            Db("UPDATE auftrag SET Fibu_Forderung=0 WHERE Auftrag IN (1001,1002,1003)")
+            DatenbankAbfrage("UPDATE auftrag SET Fibu_Forderung=0 WHERE Auftrag IN (1001,1002,1003)")
             StarteImProgramm(Programm)
             Assert.True(Warte(Function() Decrypt(Get_InI("Settings", "ImportValue")) = CStr(TrialMax)), "Zähler nicht fortgeschrieben")
             Assert.Equal({"Gutschrift240003.zip"}, Dateien())
@@ -402,7 +395,7 @@ Public Class ExportTests
         Assert.Equal(File.ReadAllBytes(Path.Combine(Quelle, "A2.pdf")), File.ReadAllBytes(Path.Combine(Ablage, "A3.pdf")))
         ' Ohne ZIP (PDF fehlt) wird nichts abgelegt.
         Assert.Equal("ERROR: passende PDF nicht gefunden", F.Run_SYRINEX_Datensatz(0, "1001", Path.Combine(Quelle, "A9.pdf"), 1, Ziel, True))
-        Assert.Equal("1006", Db("SELECT GROUP_CONCAT(Auftrag) FROM auftrag WHERE Fibu_Forderung=1"))
+        Assert.Equal("1006", DatenbankAbfrage("SELECT GROUP_CONCAT(Auftrag) FROM auftrag WHERE Fibu_Forderung=1"))
     End Sub
 
     <Fact>
@@ -445,7 +438,7 @@ Public Class ExportTests
         Assert.Equal({17.85, 26.75, 0.0}, Positionen("1002"))
         Assert.Equal({55.0, 81.0, 9.5}, Positionen("2001"))
         ' Eine unbekannte Art (hier 4) addiert, Art 7 mit Artikel fehlt, eine Position ohne Menge ebenso.
-        Db("INSERT INTO positionen VALUES (2003, 2, 4, 1, 'Art 4', 2, 1.50), (2003, 3, 7, 1, 'Art 7', 1, 9.00), (2003, 4, 0, 1, 'ohne Menge', NULL, 9.00)")
+        DatenbankAbfrage("INSERT INTO positionen VALUES (2003, 2, 4, 1, 'Art 4', 2, 1.50), (2003, 3, 7, 1, 'Art 7', 1, 9.00), (2003, 4, 0, 1, 'ohne Menge', NULL, 9.00)")
         Assert.Equal({3.0, 13.5, 0.0}, Positionen("2003"))
         Assert.Equal({0.0, 0.0, 0.0}, Positionen("x"))
     End Sub
@@ -457,7 +450,7 @@ Public Class ExportTests
     <Fact>
     Public Sub MwSt_SatzJeDatumsfenster()
         ' Satz 1 vor dem Fenster auf 15 gesetzt, damit vorher, im Fenster und danach verschieden sind.
-        Db("UPDATE mwst SET MwSt = 15 WHERE MwSt_Satz = 1")
+        DatenbankAbfrage("UPDATE mwst SET MwSt = 15 WHERE MwSt_Satz = 1")
         Dim Satz = Function(Datum As String) String.Join("/", CType(SYRINEX_Get_MwSt(Datum), Double()))
         Assert.Equal("15/7/0", Satz("30.06.2020"))
         Assert.Equal("16/5/0", Satz("01.07.2020"))

@@ -1,4 +1,3 @@
-Imports System.Data.Odbc
 Imports System.Drawing
 Imports System.Reflection
 Imports System.Xml.Linq
@@ -73,13 +72,6 @@ Public Class KlassischTests
 
     Private Function Zeilen() As String()
         Return F.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray()
-    End Function
-
-    Private Shared Function Db(Sql As String) As String
-        Using C As New OdbcConnection(Get_NewConnectionStrg("127.0.0.1", 1, "syrinex_wawi_db", DatenbankPort, "brinebex", "brinebex", True)), Cmd As New OdbcCommand(Sql, C)
-            C.Open()
-            Return CStr(Cmd.ExecuteScalar())
-        End Using
     End Function
 
     <Fact>
@@ -244,7 +236,7 @@ Public Class KlassischTests
         Assert.All(Zeilen(), Sub(z) Assert.EndsWith("DATEI verarbeitet", z))
         Assert.Equal({"3", "3", "Start"}, {F.ToolStripUpdate.Text, F.ToolStripGesamt.Text, F.Button3.Text})
         Assert.Equal("3", Decrypt(Get_InI("Settings", "ImportValue")))
-        Assert.Equal("1", Db("SELECT Fibu_Forderung FROM auftrag WHERE Auftrag = 1002"))
+        Assert.Equal("1", DatenbankAbfrage("SELECT Fibu_Forderung FROM auftrag WHERE Auftrag = 1002"))
     End Sub
 
     <Fact>
@@ -387,11 +379,7 @@ Public Class KlassischTests
     <Fact>
     Public Sub Beenden_Ja_MerktFensterlageUndEndetDasProgramm()
         Using Programm As New ProgrammProzess()
-            Dim Ini As New INIDatei With {.Pfad = Programm.IniPfad}
-            Directory.CreateDirectory(Path.GetDirectoryName(Programm.IniPfad))
-            Ini.WertSchreiben("Settings", "FirstRun", "01.12.2026")
-            Ini.WertSchreiben("Settings", "MetroDesign", "0")
-            Ini.WertSchreiben("Settings", "ImportValue", Encrypt("0"))
+            Programm.KlassischEinrichten()
             Programm.Starte()
             Assert.True(ProgrammProzess.WarteAufFenster("^SYRINEX-to-DATEV \(Trial\)$"), "FrmMain nicht geöffnet")
             Dim Fenster As String = ProgrammProzess.Xdotool("search --onlyvisible --name ""^SYRINEX-to-DATEV \(Trial\)$""").Trim()
@@ -400,8 +388,8 @@ Public Class KlassischTests
             Assert.True(ProgrammProzess.WarteAufFenster("^SYRINEX-to-DATEV$", 20), "keine Rückfrage")
             ProgrammProzess.Xdotool("search --onlyvisible --name ^SYRINEX-to-DATEV$ key --window %@ Return")
             Assert.True(Programm.Prozess.WaitForExit(20000), "Programm läuft nach Ja weiter")
-            Assert.True(IsNumeric(Ini.WertLesen("FrmMain", "Left", "", 1024)))
-            Assert.True(IsNumeric(Ini.WertLesen("FrmMain", "Width", "", 1024)))
+            Assert.True(IsNumeric(New INIDatei With {.Pfad = Programm.IniPfad}.WertLesen("FrmMain", "Left", "", 1024)))
+            Assert.True(IsNumeric(New INIDatei With {.Pfad = Programm.IniPfad}.WertLesen("FrmMain", "Width", "", 1024)))
         End Using
     End Sub
 

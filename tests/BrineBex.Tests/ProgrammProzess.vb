@@ -22,6 +22,15 @@ Public Class ProgrammProzess
         End Get
     End Property
 
+    ''' <summary>Einstellungen eines früheren Starts mit MetroDesign=0 (klassisches Design).</summary>
+    Public Sub KlassischEinrichten()
+        Directory.CreateDirectory(Path.GetDirectoryName(IniPfad))
+        Dim Ini As New INIDatei With {.Pfad = IniPfad}
+        Ini.WertSchreiben("Settings", "FirstRun", "01.12.2026")
+        Ini.WertSchreiben("Settings", "MetroDesign", "0")
+        Ini.WertSchreiben("Settings", "ImportValue", Encrypt("0"))
+    End Sub
+
     Public Sub Starte(ParamArray Schalter As String())
         Dim Info As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "BrineBex.exe") & """ " & String.Join(" ", Schalter)) With {
             .UseShellExecute = False, .WorkingDirectory = Home, .RedirectStandardOutput = True, .RedirectStandardError = True}

@@ -55,11 +55,7 @@ Public Class StartTests
     <Fact>
     Public Sub MetroDesignNull_OeffnetDasKlassischeHauptfenster()
         Using Programm As New ProgrammProzess()
-            Dim Ini As New INIDatei With {.Pfad = Programm.IniPfad}
-            Directory.CreateDirectory(Path.GetDirectoryName(Programm.IniPfad))
-            Ini.WertSchreiben("Settings", "FirstRun", "01.12.2026")
-            Ini.WertSchreiben("Settings", "MetroDesign", "0")
-            Ini.WertSchreiben("Settings", "ImportValue", Encrypt("0"))
+            Programm.KlassischEinrichten()
             Programm.Starte()
             Assert.True(ProgrammProzess.WarteAufFenster("^SYRINEX-to-DATEV \(Trial\)$"), "FrmMain nicht geöffnet")
             Assert.False(Programm.Prozess.HasExited)

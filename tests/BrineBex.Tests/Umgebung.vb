@@ -34,6 +34,14 @@ Public Module Umgebung
         Write_INI("Database", "Windowsanmeldung", "0")
     End Sub
 
+    ''' <summary>Führt einen SQL-Befehl in der Stand-in-Datenbank aus und liefert den ersten Wert als Text.</summary>
+    Public Function DatenbankAbfrage(Befehl As String) As String
+        Using C As New Odbc.OdbcConnection(Get_NewConnectionStrg("127.0.0.1", 1, "syrinex_wawi_db", DatenbankPort, "brinebex", "brinebex", True)), Cmd As New Odbc.OdbcCommand(Befehl, C)
+            C.Open()
+            Return Convert.ToString(Cmd.ExecuteScalar())
+        End Using
+    End Function
+
     ''' <summary>Lädt Schema und Beispieldaten der Stand-in-Datenbank neu.</summary>
     Public Sub DatenbankZuruecksetzen()
         Dim Skript As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "stubs", "db", "start-db.sh"))
