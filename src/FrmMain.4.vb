@@ -459,8 +459,8 @@ Partial Public Class FrmMain
                 mandantVersion = GetFolderSettings("Settings", "Version", "", TestMandant)
                 If mandantVersion = PKtName Then
 
-                    AlreadyUsedMandant = Val(GetFolderSettings("MandantSettings", "MandantName", "", TestMandant))
-                    If AlreadyUsedMandant = ComboBox2.Text Then
+                    AlreadyUsedMandant = GetFolderSettings("MandantSettings", "MandantName", "", TestMandant)
+                    If AlreadyUsedMandant <> ComboBox2.Text Then
 
                         CanCopySYRINEXDatevSettings = False
                         TextBox6.Text = ""
@@ -1142,6 +1142,8 @@ Partial Public Class FrmMain
     Private Sub SettingsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SettingsToolStripMenuItem.Click, Button5.Click
 
         Application.DoEvents()
+        ' Wie der gesperrte Einstellungen-Reiter im Metro-Fenster: erst nach geprüfter Verbindung.
+        If ToolStripStatus.Text <> "Verbindung OK" Then Exit Sub
 
         Try
             frmSettings.ShowDialog()
@@ -1157,6 +1159,9 @@ Partial Public Class FrmMain
 
         Try
             FrmUpdate.ShowDialog()
+            ' Unter Mono schließt Application.Exit im modalen Dialog alle Fenster, beendet aber die
+            ' Hauptschleife nicht: End beendet das Programm, wenn das Update gestartet wurde.
+            If UpdateMyVersion Then End
             FrmUpdate.Close()
         Catch ex As System.Exception
         End Try
@@ -1288,7 +1293,8 @@ Partial Public Class FrmMain
             If SaveFileDialog1.ShowDialog() = DialogResult.OK Then
                 fDialog = SaveFileDialog1.FileName
                 If fDialog <> "" Then
-                    If fDialog = IniFileName Then
+                    ' Beide Namen als volle Pfade vergleichen (Monos Dialog schreibt "/").
+                    If Path.GetFullPath(fDialog) = Path.GetFullPath(IniFileName) Then
                         MessageBox.Show(Me, "Geladene Einstellungen können nicht überschrieben werden", PKtName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     Else
                         If File.Exists(fDialog) Then

@@ -848,8 +848,7 @@ Partial Class FrmMain
         Me.IconButton4.Name = "IconButton4"
         Me.IconButton4.Size = New System.Drawing.Size(110, 26)
         Me.IconButton4.TabIndex = 58
-        Me.IconButton4.Text = "Liste leeren"
-        Me.ToolTip1.SetToolTip(Me.IconButton4, "Einträge der Liste entfernen")
+        Me.IconButton4.Visible = False
         Me.IconButton4.UseVisualStyleBackColor = True
         '
         'IconButton6

@@ -41,8 +41,8 @@ Partial Public Class FrmMainMetro
                 mandantVersion = GetFolderSettings("Settings", "Version", "", TestMandant)
                 If mandantVersion = PKtName Then
 
-                    AlreadyUsedMandant = Val(GetFolderSettings("MandantSettings", "MandantName", "", TestMandant))
-                    If AlreadyUsedMandant = ComboBox2.Text Then
+                    AlreadyUsedMandant = GetFolderSettings("MandantSettings", "MandantName", "", TestMandant)
+                    If AlreadyUsedMandant <> ComboBox2.Text Then
 
                         CanCopySYRINEXDatevSettings = False
                         TextBox6.Text = ""
@@ -305,6 +305,9 @@ Partial Public Class FrmMainMetro
 
         Try
             FrmUpdate.ShowDialog()
+            ' Under Mono, Application.Exit inside the modal dialog closes every window but leaves the
+            ' main loop running: End ends the program once the update was started.
+            If UpdateMyVersion Then End
             FrmUpdate.Close()
         Catch ex As System.Exception
         End Try

@@ -207,6 +207,7 @@ Public Module MainModul
                                         UpdateMyVersion = True
                                         FrmSplashScreen.Close()
                                         Application.Exit()
+                                        Exit Sub
                                     End If
                                 End If
                             End If

@@ -294,10 +294,12 @@ Public Class KlassischTests
     Public Sub Menues_OeffnenIhreFenster()
         Oeffne()
         Dim Fenster As New List(Of String)
-        For Each Eintrag In {F.SettingsToolStripMenuItem, F.UpdateToolStripMenuItem, F.ToolStripMenuItem1, F.ToolStripMenuItem2, F.SeriennummerAnfordernToolStripMenuItem}
+        ' Die Einstellungen öffnen sich erst nach geprüfter Verbindung.
+        Assert.Empty(Dialoge.Beantworte(Sub() F.SettingsToolStripMenuItem.PerformClick(), DialogResult.Cancel).Texte)
+        For Each Eintrag In {F.UpdateToolStripMenuItem, F.ToolStripMenuItem1, F.ToolStripMenuItem2, F.SeriennummerAnfordernToolStripMenuItem}
             Fenster.AddRange(Dialoge.Beantworte(Sub() Eintrag.PerformClick(), DialogResult.Cancel).Texte)
         Next
-        Assert.Equal({"SYRINEX-to-DATEV-Einstellungen", "Programm auf Update prüfen", "SYRINEX-to-DATEV-Informationen",
+        Assert.Equal({"Programm auf Update prüfen", "SYRINEX-to-DATEV-Informationen",
                       "https://www.helpdesk.example/vbnet/webpage.html", "Seriennummer anfordern"}, Fenster)
         Assert.False(F.IniDateiLadenToolStripMenuItem.Available Or F.ProgrammRegistrierenToolStripMenuItem.Available)
     End Sub
@@ -318,6 +320,18 @@ Public Class KlassischTests
         Assert.True(TrialModus)
         Assert.EndsWith("(Trial)", F.Text)
         Assert.Equal("", CStr(ReadRegistryValue("ProductKey")))
+    End Sub
+
+    <Fact>
+    Public Sub Sichern_VerweigertDieGeladeneDatei()
+        ' Wie MainModul: Ordner mit angehängtem Backslash, Monos Dialog liefert "/".
+        IniFileName = AddBackslash(Ordner) & "system.atd"
+        Oeffne()
+        Dim Inhalt As String = File.ReadAllText(Path.Combine(Ordner, "system.atd"))
+        Dim D As Dialoge = Dialoge.BeantworteMit(Sub() F.SichernToolStripMenuItem.PerformClick(), Function(b) MenueTests.Datei(b, F.SaveFileDialog1, Path.Combine(Ordner, "system.atd")),
+                                                 Function(b) DialogResult.Yes, Function(b) DialogResult.OK)
+        Assert.Equal("Geladene Einstellungen können nicht überschrieben werden", D.Texte.Last())
+        Assert.Equal(Inhalt, File.ReadAllText(Path.Combine(Ordner, "system.atd")))
     End Sub
 
     <Fact>

@@ -128,6 +128,26 @@ Public Class MandantTests
     End Sub
 
     <Fact>
+    Public Sub Speichern_QuellordnerEinesAnderenMandantenWirdAbgewiesen_EigenerBleibt()
+        F = DatenbankTests.Oeffne()
+        Dim Q As String = Neu("quelle")
+        F.TextBox6.Text = Q
+        Dialoge.Beantworte(Sub() F.MetroButton1.PerformClick(), DialogResult.Yes, DialogResult.OK)
+        F.ComboBox2.SelectedIndex = 1
+        F.TextBox6.Text = Q
+        Dim D As Dialoge = Dialoge.Beantworte(Sub() F.MetroButton1.PerformClick(), DialogResult.Yes, DialogResult.OK, DialogResult.OK)
+        Assert.Equal("Dieses Verzeichniss wird bereits für Bürotechnik Müller GmbH verwendet", D.Texte(1))
+        Assert.Equal({"", ""}, {F.TextBox6.Text, Get_InI("MandantSettings1", "Source")})
+        Assert.Equal({"Bürotechnik Müller GmbH", "1"}, {GetFolderSettings("MandantSettings", "MandantName", "", Q), GetFolderSettings("MandantSettings", "MandantID", "", Q)})
+
+        F.ComboBox2.SelectedIndex = 0
+        Assert.Equal(Q, F.TextBox6.Text)
+        D = Dialoge.Beantworte(Sub() F.MetroButton1.PerformClick(), DialogResult.Yes, DialogResult.OK)
+        Assert.Equal("Einstellungen gespeichert", D.Texte(1))
+        Assert.Equal(Q, Get_InI("MandantSettings0", "Source"))
+    End Sub
+
+    <Fact>
     Public Sub Speichern_AbgelehnteEinstellungen_HaltenAktionenGesperrt()
         F = DatenbankTests.Oeffne()
         F.TextBox6.Text = Path.Combine(Ordner, "fehlt")

@@ -121,7 +121,7 @@ Public Class MenueTests
     End Sub
 
     ''' <summary>Trägt im Mono-Dateidialog (Sichern/Laden) Pfad ein und klickt danach dessen OK-Knopf.</summary>
-    Private Shared Function Datei(Fenster As Form, Dialog As FileDialog, Pfad As String) As DialogResult
+    Friend Shared Function Datei(Fenster As Form, Dialog As FileDialog, Pfad As String) As DialogResult
         Dim Feld = Function(Name As String) GetType(FileDialog).GetField(Name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Dialog)
         CType(Feld("fileNameComboBox"), ComboBox).Text = Pfad
         Fenster.BeginInvoke(New MethodInvoker(AddressOf CType(Feld("openSaveButton"), Button).PerformClick))

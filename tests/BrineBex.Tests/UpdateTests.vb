@@ -147,21 +147,52 @@ Public Class UpdateTests
 
     Private Shared ReadOnly Updater As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "AutoUpdate.exe")
 
+    ''' <summary>Antwortet Ja auf die Updatefrage: der Updater erhält seine Codes, das Programm endet.</summary>
+    Private Shared Sub JaStartetDenUpdaterUndEndet(Programm As ProgrammProzess, Server As Quelle)
+        ProgrammProzess.Xdotool("search --onlyvisible --name ""^Yes$"" mousemove --window %1 5 5 click 1")
+        Dim Protokoll As String = Path.Combine(Programm.Home, "AutoUpdate.txt")
+        Dim Ende As Date = Date.Now.AddSeconds(20)
+        Do Until File.Exists(Protokoll) OrElse Date.Now > Ende
+            Thread.Sleep(200)
+        Loop
+        Assert.Equal(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "BrineBex.exe") & "|" & Server.Url & "|BrineBex.exe|&**#@!|", File.ReadAllText(Protokoll).TrimEnd())
+        Assert.True(Programm.Prozess.WaitForExit(20000), "Programm läuft nach Ja weiter")
+    End Sub
+
     <Fact>
-    Public Sub Start_FragtNachDemUpdate_JaStartetDenUpdaterMitDenCodes()
+    Public Sub Start_FragtNachDemUpdate_JaStartetDenUpdaterMitDenCodesUndEndet()
         Using Server As New Quelle(), Programm As ProgrammProzess = ProgrammMitUpdate(Server)
             Try
                 Programm.Starte()
                 Assert.True(ProgrammProzess.WarteAufFenster("^SYRINEX-to-DATEV$"), "keine Updatefrage")
                 Assert.True(File.Exists(Updater))
-                ProgrammProzess.Xdotool("search --onlyvisible --name ""^Yes$"" mousemove --window %1 5 5 click 1")
-                Dim Protokoll As String = Path.Combine(Programm.Home, "AutoUpdate.txt")
-                Dim Ende As Date = Date.Now.AddSeconds(20)
-                Do Until File.Exists(Protokoll) OrElse Date.Now > Ende
-                    Thread.Sleep(200)
-                Loop
-                Assert.Equal(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "BrineBex.exe") & "|" & Server.Url & "|BrineBex.exe|&**#@!|", File.ReadAllText(Protokoll).TrimEnd())
+                JaStartetDenUpdaterUndEndet(Programm, Server)
                 Assert.Equal({"/update.dat", "/AutoUpdate.exe"}, Server.Abrufe())
+            Finally
+                Programm.Dispose()
+                File.Delete(Updater)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Menue_UpdateJaStartetDenUpdaterUndBeendetDasProgramm()
+        Using Server As New Quelle(), Programm As ProgrammProzess = ProgrammMitUpdate(Server)
+            Try
+                Programm.Starte()
+                Assert.True(ProgrammProzess.WarteAufFenster("^SYRINEX-to-DATEV$"), "keine Updatefrage")
+                ProgrammProzess.Xdotool("search --onlyvisible --name ""^No$"" mousemove --window %1 5 5 click 1")
+                Assert.True(ProgrammProzess.WarteAufFenster("(Trial)"))
+                Thread.Sleep(2000)
+                ' Datei, dann dessen dritter sichtbarer Eintrag Update.
+                Dim Fenster As String = ProgrammProzess.Xdotool("search --onlyvisible --name ""(Trial)""").Trim()
+                ProgrammProzess.Xdotool("mousemove --window " & Fenster & " 41 14 click 1")
+                Thread.Sleep(1500)
+                ProgrammProzess.Xdotool("mousemove --window " & Fenster & " 77 81 click 1")
+                Assert.True(ProgrammProzess.WarteAufFenster("^Update$"), "kein Updateknopf")
+                ProgrammProzess.Xdotool("search --onlyvisible --name ""^Update$"" mousemove --window %1 5 5 click 1")
+                Assert.True(ProgrammProzess.WarteAufFenster("^Yes$"), "keine Updatefrage im Fenster")
+                JaStartetDenUpdaterUndEndet(Programm, Server)
             Finally
                 Programm.Dispose()
                 File.Delete(Updater)
