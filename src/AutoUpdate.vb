@@ -29,13 +29,16 @@ Public Class AutoUpdate
 
             If governo <> "" Then
                 Dim features() As String = Split(governo, "|")
-                If CStr(features(0)) > Application.ProductVersion Then
+                Dim NeueVersion As Version = Nothing, AktuelleVersion As Version = Nothing
+                ' Versions are compared part by part, so 1.10 is newer than 1.9, as in FrmUpdate.
+                If If(Version.TryParse(features(0), NeueVersion) AndAlso Version.TryParse(Application.ProductVersion, AktuelleVersion), NeueVersion > AktuelleVersion, CStr(features(0)) > Application.ProductVersion) Then
                     Dim paramaters As String = Application.ExecutablePath & "|" & RemotePath & "|" & features(1) & "|" & endSeperator & "|" & Command()
                     Try
                         Try
-                            Dim WC1 As New WebClient
-                            WC1.Credentials = New NetworkCredential(UPUserName, UPPassword)
-                            WC1.DownloadFile(RemotePath & "AutoUpdate.exe", Application.StartupPath & "\AutoUpdate.exe")
+                            Using WC1 As New WebClient
+                                WC1.Credentials = New NetworkCredential(UPUserName, UPPassword)
+                                WC1.DownloadFile(RemotePath & "AutoUpdate.exe", Application.StartupPath & "\AutoUpdate.exe")
+                            End Using
                         Catch ex As Exception
                             MessageBox.Show(ex.Message, PKtName, MessageBoxButtons.OK, MessageBoxIcon.Error)
                         End Try
@@ -75,6 +78,7 @@ Public Class AutoUpdate
             RC = False
             MsgBox("Es ist eine Problem mit dem Auto-Updater aufgetretten." & vbCr & "Bitte Kontaktieren Sie Quavitro1" & vbCr & ex.Message, MsgBoxStyle.Critical, PKtName)
         End Try
+        WC.Dispose()
         Return RC
     End Function
 

@@ -8,53 +8,47 @@ Public Class FileCompression
    Public Shared Sub CompressFile(ByVal sourceFile As String, ByVal destFile As String)
 
       ' Create the finstream object to access the source file, and the fostream object 
-      ' to write to the destination file.
-      Dim fostream As New FileStream(destFile, FileMode.Create, FileAccess.Write, FileShare.Read)
-      Dim finstream As New FileStream(sourceFile, FileMode.Open, FileAccess.Read, FileShare.Read)
+      ' to write to the destination file. Using closes the streams on an error too.
+      Using fostream As New FileStream(destFile, FileMode.Create, FileAccess.Write, FileShare.Read),
+            finstream As New FileStream(sourceFile, FileMode.Open, FileAccess.Read, FileShare.Read),
+            zipStream As New GZipStream(fostream, CompressionMode.Compress)
+         ' The GZipStream object writes to the destination file.
+         Dim readByteFromFO As Integer
+         Dim dataBytesFromFO(10000) As Byte
 
-      ' Create the GZipStream object to write to the destination file.
-      Dim zipStream As New GZipStream(fostream, CompressionMode.Compress)
-      Dim readByteFromFO As Integer
-      Dim dataBytesFromFO(10000) As Byte
-
-      ' Read the bytes from the finstream object and compress the data 
-      ' to the file by passing the bytes into GZipStream object.
-      readByteFromFO = finstream.Read(dataBytesFromFO, 0, dataBytesFromFO.Length)
-      Do While (readByteFromFO)
-         zipStream.Write(dataBytesFromFO, 0, readByteFromFO)
+         ' Read the bytes from the finstream object and compress the data 
+         ' to the file by passing the bytes into GZipStream object.
          readByteFromFO = finstream.Read(dataBytesFromFO, 0, dataBytesFromFO.Length)
-      Loop
+         Do While (readByteFromFO)
+            zipStream.Write(dataBytesFromFO, 0, readByteFromFO)
+            readByteFromFO = finstream.Read(dataBytesFromFO, 0, dataBytesFromFO.Length)
+         Loop
 
-      ' Close the GZipStream and streams.
-      zipStream.Close()
-      fostream.Close()
-      finstream.Close()
+         ' Close the GZipStream and streams.
+      End Using
    End Sub
 
    ' Decompresses the file specified by 'sourceFile' and saves it as
    ' the file specified by 'destFile'.
    Public Shared Sub DecompressFile(ByVal sourceFile As String, ByVal destFile As String)
       ' Create the file stream objects to use them to write and 
-      ' access the files.
-      Dim fostream As New FileStream(destFile, FileMode.Create, FileAccess.Write, FileShare.Read)
-      Dim finstream As New FileStream(sourceFile, FileMode.Open, FileAccess.Read, FileShare.Read)
+      ' access the files. Using closes the streams on an error too.
+      Using fostream As New FileStream(destFile, FileMode.Create, FileAccess.Write, FileShare.Read),
+            finstream As New FileStream(sourceFile, FileMode.Open, FileAccess.Read, FileShare.Read),
+            unzipStream As New GZipStream(finstream, CompressionMode.Decompress)
+         ' The GZipStream object decompresses the file.
+         Dim readByteFromFO As Integer
+         Dim dataBytesFromFO(10000) As Byte
 
-      ' Create the GZipStream object to decompress the file.
-      Dim unzipStream As New GZipStream(finstream, CompressionMode.Decompress)
-      Dim readByteFromFO As Integer
-      Dim dataBytesFromFO(10000) As Byte
-
-      ' Read the bytes from the source file by using the Read method of 
-      ' GZipStream and then write the read bytes to the destination file.
-      readByteFromFO = unzipStream.Read(dataBytesFromFO, 0, dataBytesFromFO.Length)
-      Do While (readByteFromFO)
-         fostream.Write(dataBytesFromFO, 0, readByteFromFO)
+         ' Read the bytes from the source file by using the Read method of 
+         ' GZipStream and then write the read bytes to the destination file.
          readByteFromFO = unzipStream.Read(dataBytesFromFO, 0, dataBytesFromFO.Length)
-      Loop
+         Do While (readByteFromFO)
+            fostream.Write(dataBytesFromFO, 0, readByteFromFO)
+            readByteFromFO = unzipStream.Read(dataBytesFromFO, 0, dataBytesFromFO.Length)
+         Loop
 
-      ' Close the GZipStream and streams.
-      unzipStream.Close()
-      fostream.Close()
-      finstream.Close()
+         ' Close the GZipStream and streams.
+      End Using
    End Sub
 End Class

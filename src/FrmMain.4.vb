@@ -95,7 +95,7 @@ Partial Public Class FrmMain
                     TextBox4.Text = "root"
                     TextBox3.Text = myServer
                 ElseIf Server = "" Then
-                    ComboBox4.SelectedIndex = 1
+                    ComboBox4.SelectedIndex = 0
                     SyncServer = Get_ComputerName()
                     SyncServer = SyncServer.ToUpper() & "\SQLEXPRESS"
                     TextBox1.Text = SyncServer
@@ -185,7 +185,7 @@ Partial Public Class FrmMain
         ComboBox1.Items.Add("integrierte Windowsanmeldung")
 
         ComboBox4.SelectedIndex = IIf(Get_InI("Database", "ServerTyp", "0", "") = "0", 0, 1)
-        ComboBox1.SelectedIndex = IIf(Get_InI("Database", "Windowsanmeldung", "1", "") = "1", 1, 0)
+        ComboBox1.SelectedIndex = IIf(Get_InI("Database", "Windowsanmeldung", "0", "") = "1", 1, 0)
 
     End Sub
 
@@ -755,7 +755,9 @@ Partial Public Class FrmMain
                     If KeineWeiterenDatensaetze() Then Exit For
 
                     Dim EMail_Filname As String = Get_SYRINEX_InI("MANDANT", "EMAILFILENAME", "")
-                    Dim Versand_MWST As Integer = CInt(Get_SYRINEX_InI("MANDANT", "Versand_MWST", "0"))
+                    ' Read as text, as in Verarbeite_SYRINEX_EinzelDatei: a value that is no number fails
+                    ' at CInt below, inside the Try, and only skips this Mandant.
+                    Dim Versand_MWST As String = Get_SYRINEX_InI("MANDANT", "Versand_MWST", "0")
                     Dim Ziel As String = Get_InI("MandantSettings" & i, "Target", "", "")
                     Dim UpDateStatus As Boolean = IsUpdateMode(i)
                     If (EMail_Filname <> "" Or IsNumeric(Versand_MWST)) And Ziel <> "" Then
@@ -788,7 +790,7 @@ Partial Public Class FrmMain
                                     Button3.Select()
                                     If CancelRunning = True Then Exit While
                                     ' Die Ausgabe selbst (ZIP, XML, Ablage, Markierung) liegt in FrmMainMetro.
-                                    UpdateStatusStrg = FrmMainMetro.Run_SYRINEX_Datensatz(i, MyReader("Auftrag").ToString, SourceFileName, Versand_MWST, Ziel, UpDateStatus)
+                                    UpdateStatusStrg = FrmMainMetro.Run_SYRINEX_Datensatz(i, MyReader("Auftrag").ToString, SourceFileName, CInt(Versand_MWST), Ziel, UpDateStatus)
                                     AddListviewEntry(CStr(i), FileName & " für Auftrag Nr: " & MyReader("Auftrag").ToString & " " & UpdateStatusStrg)
                                     If UpdateStatusStrg = "DATEI verarbeitet" Then
                                         TCount += 1
@@ -957,8 +959,9 @@ Partial Public Class FrmMain
                         End If
 
                         MyConnection = New OdbcConnection(Get_MyConnectionStrg())
-                        MyConnection.Open()
                         Try
+                            ' An unreachable database is logged below like any other failure.
+                            MyConnection.Open()
                             Dim MyCommand As OdbcCommand = New OdbcCommand(MySQLStrg, MyConnection)
                             Dim MyReader As OdbcDataReader = MyCommand.ExecuteReader()
                             If MyReader.HasRows Then
@@ -1359,6 +1362,9 @@ Partial Public Class FrmMain
                     Next
                     i += 1
                 End While
+                ' Client sections beyond the loaded ones are emptied, so no client of the old
+                ' settings is loaded after the restart.
+                Leere_MandantSettings(i)
 
                 MessageBox.Show(Me, "Einstellungen erfolgreich geladen, Programm wird beendet und muss neu gestartet werden!", PKtName, MessageBoxButtons.OK, MessageBoxIcon.Question)
 
@@ -1366,6 +1372,9 @@ Partial Public Class FrmMain
                 Application.Exit()
 
             Catch ex As Exception
+                ' A failed write leaves the settings partly copied: it is logged and shown.
+                WriteErrorLogFile("Load_InI_Setting", New StackTrace(True).GetFrame(0).GetFileName, CStr(New StackTrace(True).GetFrame(0).GetFileLineNumber), ex.Message)
+                MessageBox.Show(Me, ex.Message, PKtName, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End If
 

@@ -23,9 +23,9 @@ Partial Public Class FrmMainMetro
         ComboDatabaseTyp.SelectedIndex = IIf(Get_InI("Database", "ServerTyp", "0", "") = "0", 0, 1)
 
         If ComboDatabaseTyp.SelectedIndex = 0 Then
-            ComboLogonType.SelectedIndex = IIf(Get_InI("Database", "Windowsanmeldung", "1", "") = "1", 1, 0)
+            ComboLogonType.SelectedIndex = IIf(Get_InI("Database", "Windowsanmeldung", "0", "") = "1", 1, 0)
         Else
-            ComboLogonType.SelectedIndex = IIf(Get_InI("Database", "Windowsanmeldung", "1", "") = "1", 1, 0)
+            ComboLogonType.SelectedIndex = IIf(Get_InI("Database", "Windowsanmeldung", "0", "") = "1", 1, 0)
         End If
 
     End Sub
@@ -320,7 +320,7 @@ Partial Public Class FrmMainMetro
                     TextBoxDatabaseBenutzerName.Text = "root"
                     TextBoxDatabasePasswort.Text = myServer
                 ElseIf Server = "" Then
-                    ComboDatabaseTyp.SelectedIndex = 1
+                    ComboDatabaseTyp.SelectedIndex = 0
                     SyncServer = Get_ComputerName()
                     SyncServer = SyncServer.ToUpper() & "\SQLEXPRESS"
                     TextBoxDatabaseServer.Text = SyncServer

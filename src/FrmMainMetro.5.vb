@@ -241,7 +241,9 @@ Partial Public Class FrmMainMetro
                     If KeineWeiterenDatensaetze() Then Exit For
 
                     Dim EMail_Filname As String = Get_SYRINEX_InI("MANDANT", "EMAILFILENAME", "")
-                    Dim Versand_MWST As Integer = CInt(Get_SYRINEX_InI("MANDANT", "Versand_MWST", "0"))
+                    ' Read as text, as in Verarbeite_SYRINEX_EinzelDatei: a value that is no number fails
+                    ' at CInt below, inside the Try, and only skips this Mandant.
+                    Dim Versand_MWST As String = Get_SYRINEX_InI("MANDANT", "Versand_MWST", "0")
                     Dim QuelleOrdner As String = Get_InI("MandantSettings" & i, "Source", "", "")
                     Dim Ziel As String = Get_InI("MandantSettings" & i, "Target", "", "")
                     Dim UpDateStatus As Boolean = IsUpdateMode(i)
@@ -276,7 +278,7 @@ Partial Public Class FrmMainMetro
                                     Button3.Select()
                                     UpdateStatusStrg = ""
                                     If CancelRunning = True Then Exit While
-                                    UpdateStatusStrg = Run_SYRINEX_Datensatz(i, MyReader("Auftrag").ToString, SourceFileName, Versand_MWST, Ziel, UpDateStatus)
+                                    UpdateStatusStrg = Run_SYRINEX_Datensatz(i, MyReader("Auftrag").ToString, SourceFileName, CInt(Versand_MWST), Ziel, UpDateStatus)
                                     AddListviewEntry(CStr(i), FileName & " für Auftrag Nr: " & MyReader("Auftrag").ToString & " " & UpdateStatusStrg)
                                     If UpdateStatusStrg = "DATEI verarbeitet" Then
                                         TCount += 1
@@ -361,8 +363,9 @@ Partial Public Class FrmMainMetro
                         End If
 
                         MyConnection = New OdbcConnection(MyConnectionStrg)
-                        MyConnection.Open()
                         Try
+                            ' An unreachable database is logged below like any other failure.
+                            MyConnection.Open()
                             Try
                                 Dim MyCommand As OdbcCommand = New OdbcCommand(MySQLStrg, MyConnection)
                                 Dim MyReader As OdbcDataReader

@@ -143,10 +143,14 @@ Partial Public Class FrmMainMetro
 
                                         Case 3
                                             'Verschieben in Fremden Order und Löschen
-                                            If Not File.Exists(AddBackslash(AblageOrdner, "\") & ExtractFileName(FileName)) Then
+                                            ' The PDF is deleted only once it was copied into
+                                            ' AblageOrdner, so a missing folder, a file of the same
+                                            ' name there or a failed copy leaves it in place.
+                                            S1 = False
+                                            If My.Computer.FileSystem.DirectoryExists(AblageOrdner) AndAlso Not File.Exists(AddBackslash(AblageOrdner, "\") & ExtractFileName(FileName)) Then
                                                 S1 = MyFileCopy(FileName, AddBackslash(AblageOrdner, "\") & ExtractFileName(FileName))
                                             End If
-                                            OK = File_Delete(FileName)
+                                            If S1 Then OK = File_Delete(FileName)
                                     End Select
                                     If UpdateAuftrag = True Then
                                         'Feld [Fibu_Forderung] in der Auftragstabelle setzen
@@ -466,7 +470,7 @@ ErrorHandler:
             Call StartSyncing(True)
             If TimerStartet Then Call StartmyTimer(True)
             ControlValue(True)
-            Button3.Text = "Run"
+            Button3.Text = "Start"
         Else
             TimerLabel(False)
         End If

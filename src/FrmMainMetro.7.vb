@@ -65,7 +65,8 @@ Partial Public Class FrmMainMetro
                 ' Client sections are read as MandantSettings0, MandantSettings1 and so on. The
                 ' copy stops at the first section whose MandantID is not numeric, so numbering
                 ' must be contiguous from 0. With sections 0, 1 and 3, only 0 and 1 are copied. A
-                ' file with no MandantSettings0 copies no clients but still reports success.
+                ' file with no MandantSettings0 copies no clients, and the active ones are emptied
+                ' below, but it still reports success.
                 While IsNumeric(Get_InI("MandantSettings" & i, "MandantID", "", NewIniFile))
                     sTest = Get_InI("MandantSettings" & i, "MandantID", "", NewIniFile)
                     Write_INI("MandantSettings" & i, "MandantID", sTest, "")
@@ -95,6 +96,9 @@ Partial Public Class FrmMainMetro
                     i += 1
                 End While
 
+                ' Client sections beyond the loaded ones are emptied, so no client of the old
+                ' settings is loaded after the restart.
+                Leere_MandantSettings(i)
 
                 MetroFramework.MetroMessageBox.Show(Me, "Einstellungen erfolgreich geladen, Programm wird beendet und muss neu gestartet werden!", PKtName, MessageBoxButtons.OK, MessageBoxIcon.Question)
 
@@ -104,6 +108,9 @@ Partial Public Class FrmMainMetro
                 Application.Exit()
 
             Catch ex As Exception
+                ' A failed write leaves the settings partly copied: it is logged and shown.
+                WriteErrorLogFile("Load_InI_Setting", New StackTrace(True).GetFrame(0).GetFileName, CStr(New StackTrace(True).GetFrame(0).GetFileLineNumber), ex.Message)
+                MetroFramework.MetroMessageBox.Show(Me, ex.Message, PKtName, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End If
 

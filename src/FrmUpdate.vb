@@ -23,11 +23,12 @@ Public Class FrmUpdate
             Dim MyLinkdecrypter As String = Decrypt(FTPUserName)
             Dim MyLinkdecrypterPW As String = Decrypt(FTPPasswort)
 
-            Dim request As System.Net.WebClient = New System.Net.WebClient
-            request.Credentials = New System.Net.NetworkCredential(MyLinkdecrypter, MyLinkdecrypterPW)
             Dim myURL As String = FTPURLPath & "update.dat"
-
-            Dim ZeileenText As String = request.DownloadString(myURL)
+            Dim ZeileenText As String
+            Using request As New System.Net.WebClient
+                request.Credentials = New System.Net.NetworkCredential(MyLinkdecrypter, MyLinkdecrypterPW)
+                ZeileenText = request.DownloadString(myURL)
+            End Using
 
             Dim ZeilenText() As String
             ' in ZeilenText stehen alle Datensätze zurück.

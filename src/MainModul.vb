@@ -46,7 +46,8 @@ Public Module MainModul
                 ElseIf InStr(1, LCase(commandLineArgs(i)), "/limit=") > 0 Then
                     Dim Submission() As String
                     Submission = Microsoft.VisualBasic.Split(LCase(commandLineArgs(i)), "=")
-                    If UBound(Submission) = 1 Then
+                    ' A value that is no number is ignored, as in CommandLineParameter.
+                    If UBound(Submission) = 1 AndAlso IsNumeric(Submission(1)) Then
                         DemoLimit = Submission(1)
                     End If
                 End If
@@ -205,7 +206,7 @@ Public Module MainModul
                                     If MyAutoUpdate.AutoUpdate(CommandLine, FTPURLPath, False) Then
 
                                         UpdateMyVersion = True
-                                        FrmSplashScreen.Close()
+                                        If MetroDesign Then frmSplashScreenMetro.Close() Else FrmSplashScreen.Close()
                                         Application.Exit()
                                         Exit Sub
                                     End If

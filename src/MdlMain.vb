@@ -127,38 +127,35 @@ Module MdlMain
                                  Optional ByVal ErrorFileStrg As String = "",
                                  Optional ByVal ErrorLineNumber As String = "",
                                  Optional ByVal Meldung As String = "")
-        Dim sw As StreamWriter
-
         ' Only the part after the last backslash is kept, so entries show the file name without
         ' its folder.
         ErrorFileStrg = ExtractFileName(ErrorFileStrg)
 
         Try
-            sw = New StreamWriter(LogFileName, True)
+            ' Using closes the file after a failed write too, so later entries can still be written.
+            Using sw As New StreamWriter(LogFileName, True)
 
-            If ErrorFileStrg <> "" Then
-                sw.WriteLine(Now.ToString & " Modul: " & ErrorFileStrg)
-            End If
-            If ErrorLineNumber <> "" Then
-                sw.WriteLine("Funktion: " & Fehlermeldung & " In Zeile: " & ErrorLineNumber)
-            End If
-            If Meldung <> "" Then
-                sw.WriteLine(Meldung)
-            End If
-            sw.WriteLine("")
-            sw.Close()
+                If ErrorFileStrg <> "" Then
+                    sw.WriteLine(Now.ToString & " Modul: " & ErrorFileStrg)
+                End If
+                If ErrorLineNumber <> "" Then
+                    sw.WriteLine("Funktion: " & Fehlermeldung & " In Zeile: " & ErrorLineNumber)
+                End If
+                If Meldung <> "" Then
+                    sw.WriteLine(Meldung)
+                End If
+                sw.WriteLine("")
+            End Using
         Catch ex As Exception
             ErrorFileStrg = ErrorFileStrg
         End Try
     End Sub
 
     Public Sub WriteUpdateLogFile(ByVal SqlStrg As String)
-        Dim sw As StreamWriter
-
         Try
-            sw = New StreamWriter(UpdateLogFileName, True)
-            sw.WriteLine(SqlStrg)
-            sw.Close()
+            Using sw As New StreamWriter(UpdateLogFileName, True)
+                sw.WriteLine(SqlStrg)
+            End Using
         Catch ex As Exception
         End Try
     End Sub
@@ -204,8 +201,8 @@ Module MdlMain
                 ElseIf InStr(LCase(args(I)), "/limit=") > 0 Then
                     MyText = Split(LCase(args(I)), "=")
                     ' "/LIMIT=5" splits into two parts and sets DemoLimit to 5. A value with a
-                    ' second "=" gives three parts and is ignored.
-                    If UBound(MyText) = 1 Then
+                    ' second "=" gives three parts and is ignored, as is a value that is no number.
+                    If UBound(MyText) = 1 AndAlso IsNumeric(MyText(1)) Then
                         DemoLimit = CInt(MyText(1))
                     End If
                 End If
@@ -214,11 +211,11 @@ Module MdlMain
     End Sub
 
     Public Function TestInternetConnection() As Boolean
-        ' True means Send completed without an exception. The reply status is not checked.
+        ' True means the ping was answered; a timeout or an exception gives False.
         Try
-            Dim mySenden As New Ping
-            mySenden.Send(Get_InI("Settings", "PingAdresse", "1.1.1.1"))
-            Return True
+            Using mySenden As New Ping
+                Return mySenden.Send(Get_InI("Settings", "PingAdresse", "1.1.1.1")).Status = IPStatus.Success
+            End Using
         Catch ex As Exception
         End Try
 
@@ -250,7 +247,7 @@ Module MdlMain
                     MyIniPath = CompWinPath
                 Else
                     'Verzeichnis existiert noch nicht
-                    MyBool = CreateFolder(AppWinPath)
+                    MyBool = CreateFolder(CompWinPath)
                     If MyBool Then
                         MyIniPath = CompWinPath
                     Else
@@ -259,7 +256,7 @@ Module MdlMain
                             MyIniPath = AppStartPath
                         Else
                             'Verzeichnis existiert noch nicht
-                            MyBool = CreateFolder(AppWinPath)
+                            MyBool = CreateFolder(AppStartPath)
                             If MyBool Then
                                 MyIniPath = AppStartPath
                             Else
@@ -676,6 +673,19 @@ Module MdlMain
     End Sub
 
     ''' <summary>
+    ''' Empties the client sections of the main settings from MandantSettings & Ab on, as long as
+    ''' they hold a numeric MandantID.
+    ''' </summary>
+    Public Sub Leere_MandantSettings(ByVal Ab As Integer)
+        While IsNumeric(Get_InI("MandantSettings" & Ab, "MandantID", "", ""))
+            For Each Eintrag As String In {"MandantID", "Source", "Target", "Beraternummer", "Client", "Clientname", "MandantName", "CheckBox1", "CheckBox2", "CheckBox3", "CheckBox4", "CheckBox5"}
+                Write_INI("MandantSettings" & Ab, Eintrag, "", "")
+            Next
+            Ab += 1
+        End While
+    End Sub
+
+    ''' <summary>
     ''' Joins with MyOperator only when both sides have content. ("a", "b", ", ") gives "a, b", and
     ''' a blank existing text gives just the addition. With NoEmpty, a blank addition leaves the
     ''' text unchanged. Whitespace-only counts as blank.
@@ -738,9 +748,6 @@ Module MdlMain
                                 ByVal Target As String) As Boolean
         Try
 
-            Dim samplefile As FileStream
-            Dim tempfile As FileStream
-
             Dim CHUNKSIZE As Integer = 30720
 
             ' A VB array bound is the upper index, so the buffer holds CHUNKSIZE + 1 bytes. Each
@@ -749,21 +756,21 @@ Module MdlMain
             Dim numBytesRead As Integer
 
             ' Open existing file for read
-            samplefile = New FileStream(Source, FileMode.Open, FileAccess.Read, FileShare.Read)
+            Using samplefile As New FileStream(Source, FileMode.Open, FileAccess.Read, FileShare.Read)
 
-            ' Create temp file for write
-            tempfile = New FileStream(Target, FileMode.Create, FileAccess.Write)
+                ' Create temp file for write
+                Using tempfile As New FileStream(Target, FileMode.Create, FileAccess.Write)
 
-            ' Loop until we're at the end of the sample file.
-            Do While (samplefile.Position < samplefile.Length)
-                ' Read from sample file and write to temp file.
-                numBytesRead = samplefile.Read(RawData, 0, CHUNKSIZE)
-                tempfile.Write(RawData, 0, numBytesRead)
-            Loop
+                    ' Loop until we're at the end of the sample file.
+                    Do While (samplefile.Position < samplefile.Length)
+                        ' Read from sample file and write to temp file.
+                        numBytesRead = samplefile.Read(RawData, 0, CHUNKSIZE)
+                        tempfile.Write(RawData, 0, numBytesRead)
+                    Loop
 
-            ' Close files.
-            samplefile.Close()
-            tempfile.Close()
+                    ' Close files, also when a read or write fails.
+                End Using
+            End Using
             Return True
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "Error")

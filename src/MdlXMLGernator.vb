@@ -412,9 +412,13 @@ Module MdlXMLGernator
                             DelivDat = FormatiereDatum(dr("Lieferdatum"), "yyyy-MM-dd")
                         End If
 
+                        ' Declared before the Try, so the catch below can close it after an error.
+                        Dim writer As System.Xml.XmlTextWriter = Nothing
+                        ' Set when a position fails; the incomplete invoice is then no success.
+                        Dim Positionen_Fehler As Boolean = False
                         Try
                             ' Opening the writer creates FileName or overwrites it.
-                            Dim writer As System.Xml.XmlTextWriter = New System.Xml.XmlTextWriter(FileName, System.Text.Encoding.UTF8)
+                            writer = New System.Xml.XmlTextWriter(FileName, System.Text.Encoding.UTF8)
                             writer.WriteStartDocument(True)
                             writer.Formatting = System.Xml.Formatting.Indented
                             writer.Indentation = 2
@@ -868,8 +872,9 @@ Module MdlXMLGernator
                                     ' A failure in the position query or in any position row lands
                                     ' here and is logged. The remaining positions are not written,
                                     ' but the surcharges and totals after this block are still
-                                    ' emitted. The file is then completed and result can become
-                                    ' True even though only some of the items were written.
+                                    ' emitted. The file is then completed, but result stays False,
+                                    ' because only some of the items were written.
+                                    Positionen_Fehler = True
                                     Dim CallingFileName As String = New System.Diagnostics.StackTrace(True).GetFrame(0).GetFileName()
                                     Dim CallingFileLinenumber As Integer = New System.Diagnostics.StackTrace(True).GetFrame(0).GetFileLineNumber()
                                     WriteErrorLogFile("Create_Invoice_XML", CallingFileName, CallingFileLinenumber, ex.Message)
@@ -878,6 +883,7 @@ Module MdlXMLGernator
                                 Cn_pos.Dispose()
 
                             Catch ex As Exception
+                                Positionen_Fehler = True
                                 Dim CallingFileName As String = New System.Diagnostics.StackTrace(True).GetFrame(0).GetFileName()
                                 Dim CallingFileLinenumber As Integer = New System.Diagnostics.StackTrace(True).GetFrame(0).GetFileLineNumber()
                                 WriteErrorLogFile("Create_Invoice_XML", CallingFileName, CallingFileLinenumber, ex.Message)
@@ -1069,11 +1075,12 @@ Module MdlXMLGernator
 
                             ' Tax lines are written from slot 2 down to slot 0, and only for slots
                             ' whose net is positive. A slot that Art 6 or 11 rows drove to zero or
-                            ' below gets no tax line.
+                            ' below gets no tax line. Where gross equals net (tax modes 3 to 5) no
+                            ' tax was applied, and the line states the rate 0.
                             For i = 2 To 0 Step -1
                                 If Steuer_Netto(i) > 0.0 Then
                                     writer.WriteStartElement("tax_line")
-                                    writer.WriteAttributeString("tax", FormatiereBetrag(SteuerArray(i)))
+                                    writer.WriteAttributeString("tax", FormatiereBetrag(If(Steuer_Brutto(i) = Steuer_Netto(i), 0, SteuerArray(i))))
                                     writer.WriteAttributeString("net_price_line_amount", FormatiereBetrag(Steuer_Netto(i)))
                                     writer.WriteAttributeString("gross_price_line_amount", FormatiereBetrag(Steuer_Brutto(i)))
                                     writer.WriteAttributeString("tax_amount", FormatiereBetrag(Steuer_Tax(i)))
@@ -1092,9 +1099,10 @@ Module MdlXMLGernator
                             writer.Close()
 
                             ' result becomes True only after the writer closed without an
-                            ' exception.
-                            result = True
+                            ' exception, and only when every position was written.
+                            If Not Positionen_Fehler Then result = True
                         Catch ex As Exception
+                            If writer IsNot Nothing Then writer.Close()
                             Dim CallingFileName As String = New System.Diagnostics.StackTrace(True).GetFrame(0).GetFileName()
                             Dim CallingFileLinenumber As Integer = New System.Diagnostics.StackTrace(True).GetFrame(0).GetFileLineNumber()
                             WriteErrorLogFile("Create_Invoice_XML", CallingFileName, CallingFileLinenumber, ex.Message)
@@ -1475,8 +1483,10 @@ Module MdlXMLGernator
                         MWStKonto = ""
                         HeaderText = "Ausgangsrechnung"
 
+                        ' Declared before the Try, so the catch below can close it after an error.
+                        Dim writer As System.Xml.XmlTextWriter = Nothing
                         Try
-                            Dim writer As New System.Xml.XmlTextWriter(FileName, System.Text.Encoding.UTF8)
+                            writer = New System.Xml.XmlTextWriter(FileName, System.Text.Encoding.UTF8)
                             writer.WriteStartDocument(True)
                             writer.Formatting = System.Xml.Formatting.Indented
                             writer.Indentation = 2
@@ -1507,7 +1517,9 @@ Module MdlXMLGernator
                                     ' Despite its name, NettoAmount holds the slot's gross. Each
                                     ' ledger entry's amount is therefore the gross for that rate.
                                     NettoAmount = MdlMain.FormatiereBetrag(Artikeln_Steuer_Brutto(No))
-                                    Steuer_String = MdlMain.FormatiereBetrag(SteuerArray(No))
+                                    ' Where gross equals net (tax modes 3 to 5) no tax was applied,
+                                    ' and the entry states the rate 0.
+                                    Steuer_String = MdlMain.FormatiereBetrag(If(Artikeln_Steuer_Brutto(No) = Artikeln_Steuer_Netto(No), 0, SteuerArray(No)))
                                     Use_Skonto_Default = False
 
                                     If IsDate(dr("SkontoDatum1").ToString) And IsNumeric(dr("Skonto1")) = True _
@@ -1656,6 +1668,7 @@ Module MdlXMLGernator
                             result = True
 
                         Catch ex As Exception
+                            If writer IsNot Nothing Then writer.Close()
                             ' The logged location is this catch block; ex.Message identifies the
                             ' failure.
                             Dim CallingFileName As String = New System.Diagnostics.StackTrace(True).GetFrame(0).GetFileName()

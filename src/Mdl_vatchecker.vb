@@ -49,6 +49,7 @@ Public Module Mdl_vatchecker
         ' address stay empty.
         If External = False Then
             UID_Valid = True
+            UeberpruefeUID = True
             Exit Function
         End If
 
@@ -84,6 +85,7 @@ Public Module Mdl_vatchecker
 
         If ret.Contains("<valid>true</valid>") Then
             UID_Valid = True
+            UeberpruefeUID = True
             ' loading name
             Dim settings As New XmlReaderSettings()
             Dim reader As XmlReader

@@ -53,9 +53,10 @@ Public Class MultipleFileSystemWatcher
  ''' <param name="Path">Path to remove.</param>
  Public Sub RemovePath(ByVal Path As String)
   ' Iterates over a copy so removing from lWatcher inside the loop does not break the enumeration.
-  ' Every watcher with an equal Path is removed.
+  ' Every watcher with an equal Path is stopped, released and removed.
   For Each Watcher As FileSystemWatcher In lWatcher.ToList()
    If Watcher.Path = Path Then
+    Watcher.Dispose()
     lWatcher.Remove(Watcher)
    End If
   Next Watcher
@@ -65,6 +66,7 @@ Public Class MultipleFileSystemWatcher
  ''' Removes all paths from the watch list.
  ''' </summary>
  Public Sub RemoveAll()
+  lWatcher.ForEach(Sub(Watcher) Watcher.Dispose())
   lWatcher.Clear()
  End Sub
 
@@ -123,6 +125,8 @@ Public Class MultipleFileSystemWatcher
         handler.DynamicInvoke(New Object() {sender, e})
         success = True
        Catch ex As Exception
+        ' A failing listener is not called again for this notice, so the others still get it.
+        Exit While
        End Try
       End While
      End If

@@ -36,9 +36,10 @@ Public Module mdlDatabase
                     ' MSSQL
                     AbfrageQuery = "SELECT * FROM INFORMATION_SCHEMA.COLUMNS WHERE TABLE_NAME = ?"
                 Else
-                    ' LIKE '%' matches every non-null column name, so this returns the same rows
-                    ' as the MSSQL query.
-                    AbfrageQuery = "SELECT * FROM INFORMATION_SCHEMA.COLUMNS WHERE column_name LIKE '%'  AND TABLE_NAME = ?"
+                    ' LIKE '%' matches every non-null column name. MySQL lists the tables of all
+                    ' databases here, so only the connected one (DATABASE()) is read, as the MSSQL
+                    ' query reads only its own database.
+                    AbfrageQuery = "SELECT * FROM INFORMATION_SCHEMA.COLUMNS WHERE column_name LIKE '%'  AND TABLE_NAME = ? AND TABLE_SCHEMA = DATABASE()"
                 End If
 
 
@@ -331,8 +332,8 @@ Public Module mdlDatabase
 
     ''' <summary>
     ''' Runs SQLStrg on a new connection built by Get_MyConnectionStrg. Returns False when that
-    ''' connection cannot be opened. The outer handler is reached only if building the string
-    ''' throws.
+    ''' connection cannot be opened or the statement fails. The outer handler is reached only if
+    ''' building the string throws.
     ''' </summary>
     Public Function ExeCuteQuery(SQLStrg As String) As Boolean
 
@@ -357,6 +358,7 @@ Public Module mdlDatabase
                     MyCommand = New OdbcCommand(SQLStrg, MyTest)
                     MyCommand.ExecuteReader()
                     MyCommand.Dispose()
+                    ExeCuteQuery = True
 
                 Catch ex As Exception
 
@@ -365,9 +367,8 @@ Public Module mdlDatabase
                 MyTest.Close()
                 MyTest.Dispose()
 
-                ' True only means the connection opened and closed. A failing command is swallowed
-                ' above, so the result does not tell whether the statement ran.
-                ExeCuteQuery = True
+                ' True means the statement ran. A failing command is swallowed above and leaves
+                ' the result False.
 
             Catch ex As Exception
 

@@ -1209,10 +1209,10 @@ Module mdlafs
     End Function
     ''' <summary>
     ''' Five slots in order: Artikelnummer, Bezeichnung, Umsatzsteuer, Währung, Warengruppe. They
-    ''' are held as Double and stay 0 when no row is read.
+    ''' are held as text and stay Nothing when no row is read.
     ''' </summary>
     Public Function SYRINEX_Get_Artikel(ByVal ArtikelID As String) As Array
-        Dim Back(4) As Double
+        Dim Back(4) As String
         Dim MyCount As Integer = 0
 
         If IsNumeric(ArtikelID) Then

@@ -24,6 +24,7 @@ Public Class DatenbankTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         If F IsNot Nothing Then F.Dispose()
+        FirstRun = False
     End Sub
 
     ''' <summary>Öffnet ein neues Hauptfenster (Load läuft) und beantwortet, was dabei aufgeht.</summary>
@@ -124,7 +125,11 @@ Public Class DatenbankTests
 
     <Fact>
     Public Sub Servertyp_SqlServerZeigtAnmeldeartUndSuche_MariaDbBlendetSieAus()
+        ' Erster Start ohne Servertyp der Warenwirtschaft: SQL Server Express dieses Rechners ist vorgeschlagen.
+        FirstRun = True
         F = Oeffne()
+        Assert.Equal("0|1", F.ComboDatabaseTyp.SelectedIndex & "|" & F.ComboLogonType.SelectedIndex)
+        Assert.EndsWith("\SQLEXPRESS", F.TextBoxDatabaseServer.Text)
         F.ComboDatabaseTyp.SelectedIndex = 1
         Assert.False(F.ComboLogonType.Visible)
         Assert.False(F.IconSearchDatabaseServer.Visible)
@@ -245,6 +250,30 @@ Public Class DatenbankTests
             End Using
         End Using
         Assert.Equal("*", Get_All_Fields("gibt_es_nicht"))
+        ' Eine gleichnamige Tabelle einer anderen Datenbank bringt keine Spalte hinzu.
+        Using Root As New OdbcConnection("Driver={MySQL ODBC 3.51 Driver};Server=127.0.0.1;UID=root;PORT=" & DatenbankPort & ";Option=3")
+            Root.Open()
+            Dim Fuehre = Sub(Befehl As String)
+                             Using Cmd As New OdbcCommand(Befehl, Root)
+                                 Cmd.ExecuteNonQuery()
+                             End Using
+                         End Sub
+            Try
+                For Each Befehl In {"CREATE DATABASE bbx_andere", "CREATE TABLE bbx_andere.auftrag (Fremdspalte INT)", "GRANT SELECT ON bbx_andere.* TO 'brinebex'@'localhost'", "GRANT SELECT ON bbx_andere.* TO 'brinebex'@'127.0.0.1'"}
+                    Fuehre(Befehl)
+                Next
+                Assert.Equal(Felder, Get_All_Fields("auftrag"))
+            Finally
+                Fuehre("DROP DATABASE IF EXISTS bbx_andere")
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ExeCuteQuery_WahrNurWennDieAnweisungLief()
+        Umgebung.DatenbankEinstellungen()
+        Assert.True(ExeCuteQuery("UPDATE auftrag SET Fibu_Forderung = 1 WHERE Auftrag = 1006"))
+        Assert.False(ExeCuteQuery("UPDATE gibt_es_nicht SET Fibu_Forderung = 1"))
     End Sub
 
 End Class

@@ -218,6 +218,8 @@ Public Class ExportTests
         Assert.Equal({"RE-2024-0102.pdf", "RE-2024-0102.xml", "document.xml"}, Inhalt("RE-2024-0102", Z2).Keys.OrderBy(Function(x) x, StringComparer.Ordinal))
         Assert.Equal("Mandant 2", Xml(Inhalt("RE-2024-0102", Z2)("document.xml")).Descendants(Dokument + "clientName").Single().Value)
         Assert.Equal({Path.Combine(Quelle, "Rechnung999999.pdf").Replace("/quelle/", "/quelle\") & " -- ERROR: Kein passender Datensatz zur Datei gefunden"}, Zeilen())
+        ' Auftrag 2002 ist steuerfrei (Steuer 3): der Buchungssatz nennt den Satz 0.
+        Assert.Equal("370.70|0.00", Werte(Xml(Inhalt("RE-2024-0102", Z2)("RE-2024-0102.xml")), Ledger + "amount") & "|" & Werte(Xml(Inhalt("RE-2024-0102", Z2)("RE-2024-0102.xml")), Ledger + "tax"))
         Assert.Equal("5", F.ToolStripUpdate.Text)
         Assert.Equal("5", F.ToolStripGesamt.Text)
         Assert.Equal("5", Decrypt(ReadRegistryValue("ImportCode")))
@@ -393,6 +395,11 @@ Public Class ExportTests
         Assert.Equal({"A2.pdf", "A2b.pdf", "A3.pdf"}, Dateien(Ablage))
         Assert.Equal("alt", File.ReadAllText(Path.Combine(Ablage, "A2b.pdf")))
         Assert.Equal(File.ReadAllBytes(Path.Combine(Quelle, "A2.pdf")), File.ReadAllBytes(Path.Combine(Ablage, "A3.pdf")))
+        ' 3 ohne Ablageordner: nichts kopiert, also bleibt die PDF liegen.
+        Write_INI("MandantSettings0", "AblageOrdner", Path.Combine(Ablage, "fehlt"))
+        Pdfs(Quelle, "A4")
+        Assert.Equal("DATEI verarbeitet", F.Run_SYRINEX_Datensatz(0, "1001", AddBackslash(Quelle, "\") & "A4.pdf", 1, Ziel, False))
+        Assert.Equal({"A2.pdf", "A2b.pdf", "A4.pdf"}, Dateien(Quelle))
         ' Ohne ZIP (PDF fehlt) wird nichts abgelegt.
         Assert.Equal("ERROR: passende PDF nicht gefunden", F.Run_SYRINEX_Datensatz(0, "1001", Path.Combine(Quelle, "A9.pdf"), 1, Ziel, True))
         Assert.Equal("1006", DatenbankAbfrage("SELECT GROUP_CONCAT(Auftrag) FROM auftrag WHERE Fibu_Forderung=1"))
@@ -419,7 +426,17 @@ Public Class ExportTests
         Assert.Equal({"Kaffeebohnen 1 kg=7.00/86.67", "Kugelschreiber blau=19.00/71.40", "Briefmarken 0,95 €=0.00/9.50", "Nachlass Großabnehmer=19.00/5.95", "Porto=7.00/6.37", "Verpackung=7.00/1.07", "Eilzuschlag=7.00/10.70"}, Posten)
         Dim Summe = R.Descendants(Rechnung + "total_amount").Single()
         Assert.Equal("179.76|162.45", Summe.Attribute("total_gross_amount_excluding_third-party_collection").Value & "|" & Summe.Attribute("net_total_amount").Value)
-        Assert.Equal({"0.00:9.50:0.00", "7.00:97.95:6.86", "19.00:55.00:10.45"}, Summe.Elements(Rechnung + "tax_line").Select(Function(t) t.Attribute("tax").Value & ":" & t.Attribute("net_price_line_amount").Value & ":" & t.Attribute("tax_amount").Value))
+        Dim Steuerzeilen = Function(Doc As XDocument) Doc.Descendants(Rechnung + "tax_line").Select(Function(t) t.Attribute("tax").Value & ":" & t.Attribute("net_price_line_amount").Value & ":" & t.Attribute("tax_amount").Value)
+        Assert.Equal({"0.00:9.50:0.00", "7.00:97.95:6.86", "19.00:55.00:10.45"}, Steuerzeilen(R))
+        ' Auftrag 2002 (Steuer 3, innerhalb EU steuerfrei): die Steuerzeile nennt den Satz 0.
+        Pdfs(Quelle, "RE-2024-0102")
+        Assert.Equal("DATEI verarbeitet", F.Run_SYRINEX_Datensatz(1, "2002", Path.Combine(Quelle, "RE-2024-0102.pdf"), 2, Ziel, False))
+        Assert.Equal({"0.00:370.70:0.00"}, Steuerzeilen(Xml(Inhalt("RE-2024-0102")("RE-2024-0102.xml"))))
+        ' Scheitert eine Position (Steuerschlüssel 4 gibt es nicht), ist die Rechnung unvollständig: kein ZIP.
+        DatenbankAbfrage("UPDATE artikel SET Umsatzsteuer = 4 WHERE Artikel = 1")
+        Pdfs(Quelle, "RE-2024-0101b")
+        Assert.Equal("ERROR: Temporäre Dateien können nicht erstellt werden", F.Run_SYRINEX_Datensatz(1, "2001", Path.Combine(Quelle, "RE-2024-0101b.pdf"), 2, Ziel, False))
+        Assert.False(File.Exists(Path.Combine(Ziel, "RE-2024-0101b.zip")))
     End Sub
 
     <Fact>
@@ -441,6 +458,11 @@ Public Class ExportTests
         DatenbankAbfrage("INSERT INTO positionen VALUES (2003, 2, 4, 1, 'Art 4', 2, 1.50), (2003, 3, 7, 1, 'Art 7', 1, 9.00), (2003, 4, 0, 1, 'ohne Menge', NULL, 9.00)")
         Assert.Equal({3.0, 13.5, 0.0}, Positionen("2003"))
         Assert.Equal({0.0, 0.0, 0.0}, Positionen("x"))
+    End Sub
+
+    <Fact>
+    Public Sub Artikel_LiefertNummerBezeichnungUndSchluesselAlsText()
+        Assert.Equal({"10001", "Kugelschreiber blau", "1", "1", "1"}, CType(SYRINEX_Get_Artikel("1"), String()))
     End Sub
 
     Private Shared Function Positionen(Auftrag As String) As Double()

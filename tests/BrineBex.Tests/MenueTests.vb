@@ -116,6 +116,9 @@ Public Class MenueTests
         ' Ein ungültiger Name lässt Ping.Send sofort scheitern: TestInternetConnection ist False.
         Write_INI("Settings", "PingAdresse", "keine Adresse")
         Assert.False(TestInternetConnection())
+        ' Eine reservierte Adresse antwortet nie: Send endet ohne Ausnahme mit einer Zeitüberschreitung.
+        Write_INI("Settings", "PingAdresse", "240.0.0.1")
+        Assert.False(TestInternetConnection())
         D = Dialoge.Beantworte(Sub() F.ToolStripMenuItem2.PerformClick())
         Assert.Equal({"file:///" & Replace(Ordner, "\", "/") & "/webpage.html"}, D.Texte)
     End Sub
@@ -166,6 +169,9 @@ Public Class MenueTests
             Quelle.WertSchreiben("MandantSettings" & Nr, "Target", "/ziel/" & Nr)
             Quelle.WertSchreiben("MandantSettings" & Nr, "CheckBox5", "1")
         Next
+        ' Ein dritter Mandant der bisherigen Einstellungen, den die geladene Datei nicht hat.
+        Write_INI("MandantSettings2", "MandantID", "2")
+        Write_INI("MandantSettings2", "Source", "/alt/quelle")
         Dim D As Dialoge = Dialoge.BeantworteMit(Sub() F.LadenToolStripMenuItem.PerformClick(), Function(b) Datei(b, F.OpenFileDialog1, Quelle.Pfad), Function(b) DialogResult.OK)
         Assert.Equal("Einstellungen erfolgreich geladen, Programm wird beendet und muss neu gestartet werden!", D.Texte.Last())
         Assert.Equal({"03.11.2026", "1", "", "db.intern", "1"}, {Get_InI("Settings", "FirstRun"), Get_InI("Settings", "Variante"), Get_InI("Settings", "MetroDesignColor"),
@@ -177,6 +183,8 @@ Public Class MenueTests
         Assert.Equal(CStr(F.Left), Get_InI("FrmMainMetro", "Left"))
         ' Application.Exit hinterlässt im Testprozess ein Ende-Signal: hier abholen, nicht im nächsten Test.
         Application.DoEvents()
+        ' Der dritte Mandant der bisherigen Einstellungen ist geleert.
+        Assert.Equal("|", Get_InI("MandantSettings2", "MandantID") & "|" & Get_InI("MandantSettings2", "Source"))
     End Sub
 
     <Fact>
