@@ -20,19 +20,19 @@ Public Class AutoUpdate
         Dim RC As Boolean = False
         Try
             WC.Credentials = New NetworkCredential(UPUserName, UPPassword)
-            Dim governo As String = ""
+            Dim UpdateText As String = ""
             Try
-                governo = WC.DownloadString(RemotePath & UpdateFile)
+                UpdateText = WC.DownloadString(RemotePath & UpdateFile)
             Catch ex As Exception
                 WriteErrorLogFile("AutoUpdate", New System.Diagnostics.StackTrace(True).GetFrame(0).GetFileName, New System.Diagnostics.StackTrace(True).GetFrame(0).GetFileLineNumber, ex.Message)
             End Try
 
-            If governo <> "" Then
-                Dim features() As String = Split(governo, "|")
+            If UpdateText <> "" Then
+                Dim ZeilenText() As String = Split(UpdateText, "|")
                 Dim NeueVersion As Version = Nothing, AktuelleVersion As Version = Nothing
                 ' Versions are compared part by part, so 1.10 is newer than 1.9, as in FrmUpdate.
-                If If(Version.TryParse(features(0), NeueVersion) AndAlso Version.TryParse(Application.ProductVersion, AktuelleVersion), NeueVersion > AktuelleVersion, CStr(features(0)) > Application.ProductVersion) Then
-                    Dim paramaters As String = Application.ExecutablePath & "|" & RemotePath & "|" & features(1) & "|" & endSeperator & "|" & Command()
+                If If(Version.TryParse(ZeilenText(0), NeueVersion) AndAlso Version.TryParse(Application.ProductVersion, AktuelleVersion), NeueVersion > AktuelleVersion, ZeilenText(0) > Application.ProductVersion) Then
+                    Dim Parameters As String = Application.ExecutablePath & "|" & RemotePath & "|" & ZeilenText(1) & "|" & endSeperator & "|" & Command()
                     Try
                         Try
                             Using WC1 As New WebClient
@@ -44,11 +44,11 @@ Public Class AutoUpdate
                         End Try
                         If Not IsExecutedInIDE() Then
                             If NOWarnning Then
-                                System.Diagnostics.Process.Start(Application.StartupPath & "\AutoUpdate.exe", paramaters)
+                                System.Diagnostics.Process.Start(Application.StartupPath & "\AutoUpdate.exe", Parameters)
                                 RC = True
                             Else
                                 If vbYes = MsgBox("Es liegt ein Update vor, soll das Update durchgeführt werden?", vbYesNo, PKtName) Then
-                                    System.Diagnostics.Process.Start(Application.StartupPath & "\AutoUpdate.exe", paramaters)
+                                    System.Diagnostics.Process.Start(Application.StartupPath & "\AutoUpdate.exe", Parameters)
                                     RC = True
                                 Else
                                     Try
@@ -71,7 +71,6 @@ Public Class AutoUpdate
                         WriteErrorLogFile("AutoUpdate", New System.Diagnostics.StackTrace(True).GetFrame(0).GetFileName, New System.Diagnostics.StackTrace(True).GetFrame(0).GetFileLineNumber, ex.Message)
                         RC = False
                     End Try
-                    RC = RC
                 End If
             End If
         Catch ex As Exception

@@ -35,8 +35,8 @@ Public Class FrmSelectDB
                 ' Frame 0 is this method. Without debug symbols the file name is Nothing and the
                 ' line is 0.
                 Dim strFilename As String = stackTrace.GetFrame(0).GetFileName()
-                Dim strLineNumber As Integer = stackTrace.GetFrame(0).GetFileLineNumber()
-                WriteErrorLogFile("StartTheForm", strFilename, strLineNumber, ex.Message)
+                Dim LineNumber As Integer = stackTrace.GetFrame(0).GetFileLineNumber()
+                WriteErrorLogFile("StartTheForm", strFilename, LineNumber, ex.Message)
                 ' On an enumeration error the dialog still opens, showing the same placeholder.
                 ListBox1.Items.Add("Keinen SQL Server gefunden")
             End Try

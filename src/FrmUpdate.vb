@@ -12,27 +12,26 @@ Public Class FrmUpdate
         If FTPPasswort = "" Then Exit Sub
         If FTPURLPath = "" Then Exit Sub
 
-        Dim tmp As Boolean = TestInternetConnection()
-        If tmp = False Then
+        If TestInternetConnection() = False Then
             Label2.Text = "keine Internetverbindung"
             Label2.Visible = True
             Exit Sub
         End If
 
         Try
-            Dim MyLinkdecrypter As String = Decrypt(FTPUserName)
-            Dim MyLinkdecrypterPW As String = Decrypt(FTPPasswort)
+            Dim UPUserName As String = Decrypt(FTPUserName)
+            Dim UPPassword As String = Decrypt(FTPPasswort)
 
             Dim myURL As String = FTPURLPath & "update.dat"
-            Dim ZeileenText As String
+            Dim UpdateText As String
             Using request As New System.Net.WebClient
-                request.Credentials = New System.Net.NetworkCredential(MyLinkdecrypter, MyLinkdecrypterPW)
-                ZeileenText = request.DownloadString(myURL)
+                request.Credentials = New System.Net.NetworkCredential(UPUserName, UPPassword)
+                UpdateText = request.DownloadString(myURL)
             End Using
 
             Dim ZeilenText() As String
             ' in ZeilenText stehen alle Datensätze zurück.
-            ZeilenText = Split(ZeileenText, "|")
+            ZeilenText = Split(UpdateText, "|")
 
             Label2.Text = ZeilenText(0)
             Label5.Visible = True

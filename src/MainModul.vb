@@ -8,7 +8,7 @@ Public Module MainModul
     <STAThread>
     Public Sub Main(ByVal commandLineArgs As String())
         Dim i As Integer
-        Dim MyCSMode As Boolean
+        Dim DisableUpdate As Boolean
         Dim ShowSettings As Boolean
         Dim LastVersion As String = ""
         Dim WriteReg As String = ""
@@ -23,7 +23,7 @@ Public Module MainModul
             For i = 0 To commandLineArgs.Count - 1
                 ' Switches are compared in lower case, and unknown switches are ignored.
                 If LCase(commandLineArgs(i)) = "/disableupdate" Then
-                    MyCSMode = True
+                    DisableUpdate = True
 
                 ElseIf LCase(commandLineArgs(i)) = "/timer" Then
                     StartTimerOnStart = True
@@ -192,7 +192,7 @@ Public Module MainModul
             ' "/disableupdate" skips the whole update check. The check also needs the update file
             ' with all three values, a run outside the IDE, UseUpdateSystem and a working
             ' connection.
-            If Not MyCSMode Then
+            If Not DisableUpdate Then
                 UpdateFile = SearchForFile("update.atd", "update.ini")
                 If File_Exist(UpdateFile) = True Then
                     FTPUserName = Get_InI("Update", "Username", , UpdateFile)

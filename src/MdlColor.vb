@@ -115,7 +115,7 @@ Public Module MdlColor                                  'Werttypen 100%, insb. d
         ' Includes the form itself and controls inside panels, tabs and group boxes at any depth.
         Dim ctrlists = FindControlRecursive(New List(Of Control), Frm)                      'Alle Controls der Form holen
 
-        Dim ckb As Boolean
+        Dim Excluded As Boolean
         For Each ctrl As Control In ctrlists
             ' Exclusion is a substring test: a control is skipped when its name occurs anywhere in
             ' the list, so "Label1" in the list also skips a control named "Label". An unnamed
@@ -123,14 +123,14 @@ Public Module MdlColor                                  'Werttypen 100%, insb. d
             ' as well.
             If Len(MyExcludeControls) > 0 Then
                 If InStr(MyExcludeControls, ctrl.Name) > 0 Then
-                    ckb = True
+                    Excluded = True
                 Else
-                    ckb = False
+                    Excluded = False
                 End If
             Else
-                ckb = False
+                Excluded = False
             End If
-            If ckb = False Then
+            If Excluded = False Then
                 ' Exact type comparison: a class derived from one of these controls matches no
                 ' branch and keeps its colours.
                 If ctrl.GetType Is GetType(MetroToggle) Then                                 'Werte bei Toogle Buttons setzen
@@ -210,21 +210,21 @@ Public Module MdlColor                                  'Werttypen 100%, insb. d
             Frm.BackColor = DarkFormColor
         End If
 
-        Dim ckb As Boolean
+        Dim Excluded As Boolean
 
         ' Only direct children of the form are visited. Controls inside containers keep their
         ' colours unless they are themed separately.
         For Each ctrl As Control In Frm.Controls        'jedes Control der Form durchlaufen
             If Len(MyExcludeControls) > 0 Then
                 If InStr(MyExcludeControls, ctrl.Name) > 0 Then
-                    ckb = True
+                    Excluded = True
                 Else
-                    ckb = False
+                    Excluded = False
                 End If
             Else
-                ckb = False
+                Excluded = False
             End If
-            If ckb = False Then
+            If Excluded = False Then
                 If ctrl.GetType Is GetType(RichTextBox) Then                                 'Werte bei RichTextBox setzen
                     If ColorModus = 0 Then
                         CType(ctrl, RichTextBox).ForeColor = LightTextForeColor

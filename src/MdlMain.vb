@@ -75,10 +75,8 @@ Module MdlMain
     End Sub
 
     Public Function Get_ServerTyp() As Integer
-        Dim MyServerTyp As Integer
         ' Missing key gives server type 0. CInt throws on a non-numeric stored value.
-        MyServerTyp = CInt(Get_InI("Database", "ServerTyp", "0"))
-        Return MyServerTyp
+        Return CInt(Get_InI("Database", "ServerTyp", "0"))
     End Function
 
     ''' <summary>
@@ -147,7 +145,6 @@ Module MdlMain
                 sw.WriteLine("")
             End Using
         Catch ex As Exception
-            ErrorFileStrg = ErrorFileStrg
         End Try
     End Sub
 
@@ -406,7 +403,6 @@ Module MdlMain
             FormatiereDatum = Replace(myFormat, "MM", myMonat)
             FormatiereDatum = Replace(FormatiereDatum, "DD", myTag)
             FormatiereDatum = Replace(FormatiereDatum, "YYYY", myJahr)
-            FormatiereDatum = FormatiereDatum
 
         Catch ex As Exception
             Dim MyFileStrg = New StackTrace(True).GetFrame(0).GetFileName
@@ -739,9 +735,7 @@ Module MdlMain
     End Function
 
     Public Function ReplaceTabellenName(ByVal Tabelle As String) As String
-        Dim myStr As String = Tabelle
-        myStr = DelSpecChar(myStr)
-        Return myStr
+        Return DelSpecChar(Tabelle)
     End Function
 
     Public Function MyFile_Copy(ByVal Source As String,

@@ -73,15 +73,15 @@ Public Class MultipleFileSystemWatcher
  Private Function NewWatcher(ByVal Path As String, ByVal Pattern As String) As FileSystemWatcher
   ' The constructor throws if the folder does not exist, so nothing is added to the list. In the
   ' array constructors, this stops the remaining paths from being added.
-  Dim x As New FileSystemWatcher(Path, Pattern)
-  AddHandler x.Changed, AddressOf FswChanged
-  AddHandler x.Created, AddressOf FswCreated
-  AddHandler x.Deleted, AddressOf FswDeleted
-  AddHandler x.Error, AddressOf FswError
-  AddHandler x.Renamed, AddressOf FswRenamed
+  Dim Watcher As New FileSystemWatcher(Path, Pattern)
+  AddHandler Watcher.Changed, AddressOf FswChanged
+  AddHandler Watcher.Created, AddressOf FswCreated
+  AddHandler Watcher.Deleted, AddressOf FswDeleted
+  AddHandler Watcher.Error, AddressOf FswError
+  AddHandler Watcher.Renamed, AddressOf FswRenamed
   ' Handlers are attached before raising starts, so no early notice is lost.
-  x.EnableRaisingEvents = True
-  Return x
+  Watcher.EnableRaisingEvents = True
+  Return Watcher
  End Function
 
  Private Sub FswChanged(ByVal sender As Object, ByVal e As FileSystemEventArgs)
