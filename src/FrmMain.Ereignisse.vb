@@ -86,14 +86,14 @@ Partial Public Class FrmMain
                 isVollversion = result And MandantTest
             Else
                 Dim Server As String = CStr(SYRINEXRegistryValue("SERVERTYP"))
-                Dim myServer As String = CStr(SYRINEXRegistryValue("MYSQL"))
+                Dim MySqlPasswort As String = CStr(SYRINEXRegistryValue("MYSQL"))
 
                 If Server = "MySQL" Then
                     ComboBox4.SelectedIndex = 1
                     TextBox1.Text = "localhost"
                     ComboBox3.Text = "syrinex_wawi_db"
                     TextBox4.Text = "root"
-                    TextBox3.Text = myServer
+                    TextBox3.Text = MySqlPasswort
                 ElseIf Server = "" Then
                     ComboBox4.SelectedIndex = 0
                     SyncServer = Get_ComputerName()
@@ -439,16 +439,16 @@ Partial Public Class FrmMain
 
         Dim Mandant As String
         Dim AlreadyUsedMandant As String
-        Dim TestMandant As String = TextBox6.Text
+        Dim QuelleOrdner As String = TextBox6.Text
         Dim CanCopySYRINEXDatevSettings As Boolean = True
         Dim mandantVersion As String = ""
         Dim isDeleted As Boolean = False
-        Dim Myread As MyListItem
+        Dim MandantItem As MyListItem
 
         Try
 
-            Myread = ComboBox2.SelectedItem
-            Mandant = Myread.ItemData.ToString
+            MandantItem = ComboBox2.SelectedItem
+            Mandant = MandantItem.ItemData.ToString
             Write_INI("MandantSettings" & MyValue, "MandantID", Mandant, "")
 
             Write_SYRINEX_Setting_To_INI(Mandant, ServerTyp)
@@ -456,10 +456,10 @@ Partial Public Class FrmMain
             If My.Computer.FileSystem.DirectoryExists(TextBox6.Text) Then
 
                 'test, ob Mandant Pfad nicht schon für einen anderen Mandant verwendet wird
-                mandantVersion = GetFolderSettings("Settings", "Version", "", TestMandant)
+                mandantVersion = GetFolderSettings("Settings", "Version", "", QuelleOrdner)
                 If mandantVersion = PKtName Then
 
-                    AlreadyUsedMandant = GetFolderSettings("MandantSettings", "MandantName", "", TestMandant)
+                    AlreadyUsedMandant = GetFolderSettings("MandantSettings", "MandantName", "", QuelleOrdner)
                     If AlreadyUsedMandant <> ComboBox2.Text Then
 
                         CanCopySYRINEXDatevSettings = False
@@ -475,33 +475,33 @@ Partial Public Class FrmMain
 
                     Using New CHourGlass(Me)
 
-                        If File_Exist(AddBackslash(TestMandant, "\") & PKtName & ".atd") Then
-                            isDeleted = File_Delete(AddBackslash(TestMandant, "\") & PKtName & ".atd")
+                        If File_Exist(AddBackslash(QuelleOrdner, "\") & PKtName & ".atd") Then
+                            isDeleted = File_Delete(AddBackslash(QuelleOrdner, "\") & PKtName & ".atd")
                         Else
                             isDeleted = True
                         End If
 
-                        WriteFolderSettings("Settings", "Version", PKtName, TestMandant)
+                        WriteFolderSettings("Settings", "Version", PKtName, QuelleOrdner)
 
-                        WriteFolderSettings("MandantSettings", "Mandant", MyValue, TestMandant)
-                        WriteFolderSettings("MandantSettings", "MandantName", ComboBox2.Text, TestMandant)
-                        WriteFolderSettings("MandantSettings", "MandantID", Mandant, TestMandant)
-                        WriteFolderSettings("MandantSettings", "Source", TextBox6.Text, TestMandant)
-                        WriteFolderSettings("MandantSettings", "Target", TextBox7.Text, TestMandant)
-                        WriteFolderSettings("MandantSettings", "Beraternummer", TextBox9.Text, TestMandant)
-                        WriteFolderSettings("MandantSettings", "Client", TextBox8.Text, TestMandant)
-                        WriteFolderSettings("MandantSettings", "Clientname", TextBox10.Text, TestMandant)
+                        WriteFolderSettings("MandantSettings", "Mandant", MyValue, QuelleOrdner)
+                        WriteFolderSettings("MandantSettings", "MandantName", ComboBox2.Text, QuelleOrdner)
+                        WriteFolderSettings("MandantSettings", "MandantID", Mandant, QuelleOrdner)
+                        WriteFolderSettings("MandantSettings", "Source", TextBox6.Text, QuelleOrdner)
+                        WriteFolderSettings("MandantSettings", "Target", TextBox7.Text, QuelleOrdner)
+                        WriteFolderSettings("MandantSettings", "Beraternummer", TextBox9.Text, QuelleOrdner)
+                        WriteFolderSettings("MandantSettings", "Client", TextBox8.Text, QuelleOrdner)
+                        WriteFolderSettings("MandantSettings", "Clientname", TextBox10.Text, QuelleOrdner)
 
-                        WriteFolderSettings("MandantSettings", "CheckBox1", IIf(CheckBox1.Checked, "1", "0"), TestMandant)
-                        WriteFolderSettings("MandantSettings", "CheckBox2", IIf(CheckBox2.Checked, "1", "0"), TestMandant)
-                        WriteFolderSettings("MandantSettings", "CheckBox3", IIf(CheckBox3.Checked, "1", "0"), TestMandant)
-                        WriteFolderSettings("MandantSettings", "CheckBox4", IIf(CheckBox4.Checked, "1", "0"), TestMandant)
-                        WriteFolderSettings("MandantSettings", "CheckBox5", IIf(CheckBox5.Checked, "1", "0"), TestMandant)
+                        WriteFolderSettings("MandantSettings", "CheckBox1", IIf(CheckBox1.Checked, "1", "0"), QuelleOrdner)
+                        WriteFolderSettings("MandantSettings", "CheckBox2", IIf(CheckBox2.Checked, "1", "0"), QuelleOrdner)
+                        WriteFolderSettings("MandantSettings", "CheckBox3", IIf(CheckBox3.Checked, "1", "0"), QuelleOrdner)
+                        WriteFolderSettings("MandantSettings", "CheckBox4", IIf(CheckBox4.Checked, "1", "0"), QuelleOrdner)
+                        WriteFolderSettings("MandantSettings", "CheckBox5", IIf(CheckBox5.Checked, "1", "0"), QuelleOrdner)
 
-                        WriteFolderSettings("MandantSettings", "AblageOrdner", TextBox5.Text, TestMandant)
-                        WriteFolderSettings("MandantSettings", "Ablage", ComboBox5.SelectedIndex, TestMandant)
+                        WriteFolderSettings("MandantSettings", "AblageOrdner", TextBox5.Text, QuelleOrdner)
+                        WriteFolderSettings("MandantSettings", "Ablage", ComboBox5.SelectedIndex, QuelleOrdner)
 
-                        isDeleted = Append_SYRINEX_Setting_To_INI(Mandant, AddBackslash(TestMandant, "\") & PKtName & ".atd")
+                        isDeleted = Append_SYRINEX_Setting_To_INI(Mandant, AddBackslash(QuelleOrdner, "\") & PKtName & ".atd")
 
                         Write_INI("MandantSettings" & MyValue, "Source", TextBox6.Text, "")
 
@@ -569,7 +569,7 @@ Partial Public Class FrmMain
 
     Private Sub IconButton2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles IconButton2.Click
         Dim di As DirectoryInfo
-        Dim NewInputDir As Boolean = False
+        Dim isDeleted As Boolean = False
         Dim myOldInputDir As String = TextBox6.Text
 
         FolderBrowserDialog1.Description = "Wählen Sie Ihr Verzeichnis aus, in welchem sich die PDF Daten aus Ihrem SYRINEX-Programm befinden."
@@ -582,7 +582,7 @@ Partial Public Class FrmMain
 
                     If myOldInputDir <> TextBox6.Text Then
                         If File_Exist(AddBackslash(myOldInputDir, "\") & "SYRINEX-to-DATEV.atd") Then
-                            NewInputDir = File_Delete(AddBackslash(myOldInputDir, "\") & "SYRINEX-to-DATEV.atd")
+                            isDeleted = File_Delete(AddBackslash(myOldInputDir, "\") & "SYRINEX-to-DATEV.atd")
                         End If
                     End If
 
@@ -791,7 +791,7 @@ Partial Public Class FrmMain
                                     If CancelRunning = True Then Exit While
                                     ' Die Ausgabe selbst (ZIP, XML, Ablage, Markierung) liegt in FrmMainMetro.
                                     UpdateStatusStrg = FrmMainMetro.Run_SYRINEX_Datensatz(i, MyReader("Auftrag").ToString, SourceFileName, CInt(Versand_MWST), Ziel, UpDateStatus)
-                                    AddListviewEntry(CStr(i), FileName & " für Auftrag Nr: " & MyReader("Auftrag").ToString & " " & UpdateStatusStrg)
+                                    AddListviewEntry(i, FileName & " für Auftrag Nr: " & MyReader("Auftrag").ToString & " " & UpdateStatusStrg)
                                     If UpdateStatusStrg = "DATEI verarbeitet" Then
                                         TCount += 1
                                         UpdateCounter += 1
@@ -1045,7 +1045,7 @@ Partial Public Class FrmMain
                                 Create_Invoice_XML(AddBackslash(Quelle, "\") & "RE_" & MyReader("Vorgangsnummer").ToString & ".xml", MyReader("Auftrag").ToString, Versand_MWST)
                             End If
                             Counter += 1
-                            AddListviewEntry(CStr(Counter), MyReader("Vorgangsnummer").ToString & ".xml für Auftrag Nr: " & MyReader("Auftrag").ToString & " erstellt ")
+                            AddListviewEntry(Counter, MyReader("Vorgangsnummer").ToString & ".xml für Auftrag Nr: " & MyReader("Auftrag").ToString & " erstellt ")
                             ProgressBarValue()
                             ToolStripUpdate.Text = Counter
                             If CancelRunning = True Then
@@ -1455,7 +1455,7 @@ Partial Public Class FrmMain
 
         Try
             For i = Application.OpenForms.Count - 1 To 1 Step -1
-                Dim frm = CType(Application.OpenForms(i), Form)
+                Dim frm = Application.OpenForms(i)
                 If frm.Name <> "FrmMain" And frm.Name <> "FrmMainMetro" Then
                     frm.Close()
                 End If

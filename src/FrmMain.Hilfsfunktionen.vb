@@ -98,8 +98,8 @@ Partial Public Class FrmMain
         'Testen ob Verbindung noch Ok
         Using New CHourGlass(Me)
             If ComboBox2.Items.Count > 0 Then
-                Dim myZeit As String = mdlDatabase.Get_MyConnectionStrg()
-                If mdlafs.IsSYRINEXDataBase(myZeit, ComboBox4.SelectedIndex, False) Then
+                Dim ConnectionString As String = mdlDatabase.Get_MyConnectionStrg()
+                If mdlafs.IsSYRINEXDataBase(ConnectionString, ComboBox4.SelectedIndex, False) Then
                     'Ok, no Change
                     TestSettings = True
                 End If

@@ -152,23 +152,23 @@ Partial Public Class FrmMainMetro
     ''' <summary>
     ''' Clicking any of the database fields re-runs TestControlInput.
     ''' </summary>
-    Private Sub TextBox4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxDatabaseBenutzerName.Click
+    Private Sub TextBoxDatabaseBenutzerName_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxDatabaseBenutzerName.Click
         TestControlInput()
     End Sub
 
-    Private Sub TextBox3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxDatabasePasswort.Click
+    Private Sub TextBoxDatabasePasswort_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxDatabasePasswort.Click
         TestControlInput()
     End Sub
 
-    Private Sub TextBox11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxDatabaseName.Click
+    Private Sub TextBoxDatabaseName_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxDatabaseName.Click
         TestControlInput()
     End Sub
 
-    Private Sub TextBox1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxDatabaseServer.Click
+    Private Sub TextBoxDatabaseServer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxDatabaseServer.Click
         TestControlInput()
     End Sub
 
-    Private Sub TextBox2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxDatabasePort.Click
+    Private Sub TextBoxDatabasePort_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxDatabasePort.Click
         TestControlInput()
     End Sub
 
@@ -224,7 +224,7 @@ Partial Public Class FrmMainMetro
 
     Private Sub IconButton2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles IconButton2.Click
         Dim di As DirectoryInfo
-        Dim NewInputDir As Boolean = False
+        Dim isDeleted As Boolean = False
         Dim myOldInputDir As String = TextBox6.Text
 
         FolderBrowserDialog1.Description = "Wählen Sie Ihr Verzeichnis aus, in welchem sich die PDF Daten aus Ihrem SYRINEX-Programm befinden."
@@ -238,15 +238,14 @@ Partial Public Class FrmMainMetro
 
                     If myOldInputDir <> TextBox6.Text Then
                         If File_Exist(AddBackslash(myOldInputDir, "\") & "SYRINEX-to-DATEV.atd") Then
-                            NewInputDir = File_Delete(AddBackslash(myOldInputDir, "\") & "SYRINEX-to-DATEV.atd")
+                            isDeleted = File_Delete(AddBackslash(myOldInputDir, "\") & "SYRINEX-to-DATEV.atd")
                         End If
                     End If
 
                     ' The recursive search only runs for Variante "1". If the key is missing, the
                     ' default "0" skips it. ComboBox2.SelectedIndex is passed as is, which is -1
                     ' when nothing is selected.
-                    Dim sVariante As String = Get_InI("Settings", "Variante", "0", "")
-                    If sVariante = "1" Then
+                    If Get_InI("Settings", "Variante", "0", "") = "1" Then
                         di = New IO.DirectoryInfo(TextBox6.Text)
                         Search_Rekursiv(ComboBox2.SelectedIndex, di)
                     End If
@@ -341,11 +340,10 @@ Partial Public Class FrmMainMetro
         If Not lv Is Nothing Then
             sName = lv.Text
             sTag = lv.Tag
-            Dim sTest As String = Get_InI("Settings", "Variante", "0", "")
 
             ' Only Variante "1" opens Explorer. The item text is split on "--" and the trimmed
             ' first part is used as the path. For example, "C:\a.pdf -- x" gives "C:\a.pdf".
-            If sTest = "1" Then
+            If Get_InI("Settings", "Variante", "0", "") = "1" Then
                 sDir = ExtractFilePath(sName)
                 SplitString = Split(sName, "--")
                 sName = Trim(SplitString.GetValue(0))

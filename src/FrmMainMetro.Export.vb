@@ -23,8 +23,7 @@ Partial Public Class FrmMainMetro
         End If
 
         Dim Datev As Integer
-        Dim mDatev As String = Get_InI("Settings", "Datev-Variante", "0", "")
-        If mDatev = "0" Then
+        If Get_InI("Settings", "Datev-Variante", "0", "") = "0" Then
             Datev = 0 'Mail
         Else
             Datev = 1 'EDI

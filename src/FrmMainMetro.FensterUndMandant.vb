@@ -42,7 +42,7 @@ Partial Public Class FrmMainMetro
         ToolTip1.SetToolTip(Button3, "Startet die Verzeichnisprüfung")
     End Sub
 
-    Private Sub IconButton1_Click(sender As Object, e As EventArgs) Handles IconButtonClose.Click
+    Private Sub IconButtonClose_Click(sender As Object, e As EventArgs) Handles IconButtonClose.Click
         If Running Then Exit Sub
         Me.Close()
     End Sub
@@ -76,7 +76,7 @@ Partial Public Class FrmMainMetro
             ' shift later indices. It stops at 1, so index 0 and any form named FrmMain or
             ' FrmMainMetro are never closed here.
             For i = Application.OpenForms.Count - 1 To 1 Step -1
-                Dim frm = CType(Application.OpenForms(i), Form)
+                Dim frm = Application.OpenForms(i)
                 If frm.Name <> "FrmMain" And frm.Name <> "FrmMainMetro" Then
                     frm.Close()
                 End If
@@ -103,7 +103,7 @@ Partial Public Class FrmMainMetro
                 ' still reached.
                 Try
                     For i = Application.OpenForms.Count - 1 To 1 Step -1
-                        Dim frm = CType(Application.OpenForms(i), Form)
+                        Dim frm = Application.OpenForms(i)
                         If frm.Name <> "FrmMain" And frm.Name <> "FrmMainMetro" Then
                             frm.Close()
                         End If

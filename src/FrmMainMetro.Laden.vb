@@ -84,7 +84,7 @@ Partial Public Class FrmMainMetro
                 ' Column indexes 1 and 2 rely on the three columns created in FrmMainMetro_Load.
                 ' With a width of 400 and LVScroll plus LVPic of 40, ID gets 0 and Bezeichnung
                 ' 360.
-                ListWidth = CInt(.Width - (LVScroll + LVPic))
+                ListWidth = .Width - (LVScroll + LVPic)
                 .Columns(0).Width = LVPic
                 .Columns(1).Width = ListWidth * 0.00
                 .Columns(2).Width = ListWidth * 1
@@ -243,7 +243,7 @@ Partial Public Class FrmMainMetro
                 .HeaderStyle = ColumnHeaderStyle.Nonclickable
                 ' The width left after scroll bar and icon column is split 20/80, e.g. 360 gives
                 ' 72 and 288. Load_Extra_Form_Settings later resizes these columns.
-                TabSize = CInt(.Width - (LVScroll + LVPic))
+                TabSize = .Width - (LVScroll + LVPic)
                 .Clear()
                 With .Columns
                     .Clear()
@@ -311,14 +311,14 @@ Partial Public Class FrmMainMetro
             If FirstRun Then
 
                 Dim Server As String = CStr(SYRINEXRegistryValue("SERVERTYP"))
-                Dim myServer As String = CStr(SYRINEXRegistryValue("MYSQL"))
+                Dim MySqlPasswort As String = CStr(SYRINEXRegistryValue("MYSQL"))
 
                 If Server = "MySQL" Then
                     ComboDatabaseTyp.SelectedIndex = 1
                     TextBoxDatabaseServer.Text = "localhost"
                     TextBoxDatabaseName.Text = "syrinex_wawi_db"
                     TextBoxDatabaseBenutzerName.Text = "root"
-                    TextBoxDatabasePasswort.Text = myServer
+                    TextBoxDatabasePasswort.Text = MySqlPasswort
                 ElseIf Server = "" Then
                     ComboDatabaseTyp.SelectedIndex = 0
                     SyncServer = Get_ComputerName()

@@ -12,14 +12,14 @@ Partial Public Class FrmMainMetro
 
         Dim Mandant As String
         Dim AlreadyUsedMandant As String
-        Dim TestMandant As String = TextBox6.Text
+        Dim QuelleOrdner As String = TextBox6.Text
         Dim CanCopySYRINEXDatevSettings As Boolean = True
 
         Dim mandantVersion As String = ""
 
         Dim isDeleted As Boolean
 
-        Dim Myread As MyListItem
+        Dim MandantItem As MyListItem
 
         Dim MandantNr As Integer
 
@@ -29,8 +29,8 @@ Partial Public Class FrmMainMetro
 
         Try
 
-            Myread = ComboBox2.SelectedItem
-            Mandant = Myread.ItemData.ToString
+            MandantItem = ComboBox2.SelectedItem
+            Mandant = MandantItem.ItemData.ToString
             Write_INI("MandantSettings" & MyValue, "MandantID", Mandant, "")
 
             Write_SYRINEX_Setting_To_INI(Mandant, ServerTyp)
@@ -38,10 +38,10 @@ Partial Public Class FrmMainMetro
             If My.Computer.FileSystem.DirectoryExists(TextBox6.Text) Then
 
                 'test, ob Mandant Pfad nicht schon für einen anderen Mandant verwendet wird
-                mandantVersion = GetFolderSettings("Settings", "Version", "", TestMandant)
+                mandantVersion = GetFolderSettings("Settings", "Version", "", QuelleOrdner)
                 If mandantVersion = PKtName Then
 
-                    AlreadyUsedMandant = GetFolderSettings("MandantSettings", "MandantName", "", TestMandant)
+                    AlreadyUsedMandant = GetFolderSettings("MandantSettings", "MandantName", "", QuelleOrdner)
                     If AlreadyUsedMandant <> ComboBox2.Text Then
 
                         CanCopySYRINEXDatevSettings = False
@@ -57,33 +57,33 @@ Partial Public Class FrmMainMetro
 
                     Using New CHourGlass(Me)
 
-                        If File_Exist(AddBackslash(TestMandant, "\") & PKtName & ".atd") Then
-                            isDeleted = File_Delete(AddBackslash(TestMandant, "\") & PKtName & ".atd")
+                        If File_Exist(AddBackslash(QuelleOrdner, "\") & PKtName & ".atd") Then
+                            isDeleted = File_Delete(AddBackslash(QuelleOrdner, "\") & PKtName & ".atd")
                         Else
                             isDeleted = True
                         End If
 
-                        WriteFolderSettings("Settings", "Version", PKtName, TestMandant)
+                        WriteFolderSettings("Settings", "Version", PKtName, QuelleOrdner)
 
-                        WriteFolderSettings("MandantSettings", "Mandant", MyValue, TestMandant)
-                        WriteFolderSettings("MandantSettings", "MandantName", ComboBox2.Text, TestMandant)
-                        WriteFolderSettings("MandantSettings", "MandantID", Mandant, TestMandant)
-                        WriteFolderSettings("MandantSettings", "Source", TextBox6.Text, TestMandant)
-                        WriteFolderSettings("MandantSettings", "Target", TextBox7.Text, TestMandant)
-                        WriteFolderSettings("MandantSettings", "Beraternummer", TextBox9.Text, TestMandant)
-                        WriteFolderSettings("MandantSettings", "Client", TextBox8.Text, TestMandant)
-                        WriteFolderSettings("MandantSettings", "Clientname", TextBox10.Text, TestMandant)
+                        WriteFolderSettings("MandantSettings", "Mandant", MyValue, QuelleOrdner)
+                        WriteFolderSettings("MandantSettings", "MandantName", ComboBox2.Text, QuelleOrdner)
+                        WriteFolderSettings("MandantSettings", "MandantID", Mandant, QuelleOrdner)
+                        WriteFolderSettings("MandantSettings", "Source", TextBox6.Text, QuelleOrdner)
+                        WriteFolderSettings("MandantSettings", "Target", TextBox7.Text, QuelleOrdner)
+                        WriteFolderSettings("MandantSettings", "Beraternummer", TextBox9.Text, QuelleOrdner)
+                        WriteFolderSettings("MandantSettings", "Client", TextBox8.Text, QuelleOrdner)
+                        WriteFolderSettings("MandantSettings", "Clientname", TextBox10.Text, QuelleOrdner)
 
-                        WriteFolderSettings("MandantSettings", "CheckBox1", IIf(CheckBox1.Checked, "1", "0"), TestMandant)
-                        WriteFolderSettings("MandantSettings", "CheckBox2", IIf(CheckBox2.Checked, "1", "0"), TestMandant)
-                        WriteFolderSettings("MandantSettings", "CheckBox3", IIf(CheckBox3.Checked, "1", "0"), TestMandant)
-                        WriteFolderSettings("MandantSettings", "CheckBox4", IIf(CheckBox4.Checked, "1", "0"), TestMandant)
-                        WriteFolderSettings("MandantSettings", "CheckBox5", IIf(CheckBox5.Checked, "1", "0"), TestMandant)
+                        WriteFolderSettings("MandantSettings", "CheckBox1", IIf(CheckBox1.Checked, "1", "0"), QuelleOrdner)
+                        WriteFolderSettings("MandantSettings", "CheckBox2", IIf(CheckBox2.Checked, "1", "0"), QuelleOrdner)
+                        WriteFolderSettings("MandantSettings", "CheckBox3", IIf(CheckBox3.Checked, "1", "0"), QuelleOrdner)
+                        WriteFolderSettings("MandantSettings", "CheckBox4", IIf(CheckBox4.Checked, "1", "0"), QuelleOrdner)
+                        WriteFolderSettings("MandantSettings", "CheckBox5", IIf(CheckBox5.Checked, "1", "0"), QuelleOrdner)
 
-                        WriteFolderSettings("MandantSettings", "AblageOrdner", TextBox5.Text, TestMandant)
-                        WriteFolderSettings("MandantSettings", "Ablage", ComboBox5.SelectedIndex, TestMandant)
+                        WriteFolderSettings("MandantSettings", "AblageOrdner", TextBox5.Text, QuelleOrdner)
+                        WriteFolderSettings("MandantSettings", "Ablage", ComboBox5.SelectedIndex, QuelleOrdner)
 
-                        isDeleted = Append_SYRINEX_Setting_To_INI(Mandant, AddBackslash(TestMandant, "\") & PKtName & ".atd")
+                        isDeleted = Append_SYRINEX_Setting_To_INI(Mandant, AddBackslash(QuelleOrdner, "\") & PKtName & ".atd")
 
                         Write_INI("MandantSettings" & MyValue, "Source", TextBox6.Text, "")
 
@@ -165,7 +165,7 @@ Partial Public Class FrmMainMetro
 
     End Sub
 
-    Private Sub Button2_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonSaveDatabaseSettings.Click
+    Private Sub ButtonSaveDatabaseSettings_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonSaveDatabaseSettings.Click
 
         Dim ConnectionString As String
 
@@ -225,14 +225,14 @@ Partial Public Class FrmMainMetro
 
     End Sub
 
-    Private Sub ComboBox4_SelectedIndexChanged_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboDatabaseTyp.SelectedIndexChanged
+    Private Sub ComboDatabaseTyp_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboDatabaseTyp.SelectedIndexChanged
 
         ChangeControlPosition()
         TestControlInput()
 
     End Sub
 
-    Private Sub ComboBox1_SelectedIndexChanged_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboLogonType.SelectedIndexChanged
+    Private Sub ComboLogonType_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboLogonType.SelectedIndexChanged
 
         ChangeControlPosition()
         TestControlInput()

@@ -64,14 +64,13 @@ Partial Public Class FrmMainMetro
                                 While MyReader.Read()
                                     Button8.Select()
                                     RechNummer = FormatiereDatum(MyReader("SkontoDatum3").ToString, "MM.yyyy")
-                                    RechNummer = RechNummer
                                     If MySYRINEXDatevVariante = 0 Then
                                         FileSuccess = Create_ReceivableLedger_XML(AddBackslash(Quelle, "\") & "RE_" & MyReader("Vorgangsnummer").ToString & ".xml", MyReader("Auftrag").ToString, Versand_MWST)
                                     Else
                                         FileSuccess = Create_Invoice_XML(AddBackslash(Quelle, "\") & "RE_" & MyReader("Vorgangsnummer").ToString & ".xml", MyReader("Auftrag").ToString, Versand_MWST)
                                     End If
                                     Counter += 1
-                                    AddListviewEntry(CStr(Counter), MyReader("Vorgangsnummer").ToString & ".xml für Auftrag Nr: " & MyReader("Auftrag").ToString & " erstellt ")
+                                    AddListviewEntry(Counter, MyReader("Vorgangsnummer").ToString & ".xml für Auftrag Nr: " & MyReader("Auftrag").ToString & " erstellt ")
                                     ProgressBarValue()
                                     UpdateCounterTotal += 1
                                     ToolStripUpdate.Text = UpdateCounterTotal
@@ -128,7 +127,7 @@ Partial Public Class FrmMainMetro
         End Try
     End Sub
 
-    Private Sub MetroButton5_Click(sender As Object, e As EventArgs) Handles Button8.Click
+    Private Sub Button8_Click(sender As Object, e As EventArgs) Handles Button8.Click
         Dim Counter As Integer = 0
         If Button8.Text = "Test" Then
             Dim Result As DialogResult = MetroMessageBox.Show(Me, "Sollen Strukturierte Auftrags-Daten (.xml) im Zielverzeichnis erstellt werden?", PKtName, MessageBoxButtons.YesNo, MessageBoxIcon.Question)
@@ -279,7 +278,7 @@ Partial Public Class FrmMainMetro
                                     UpdateStatusStrg = ""
                                     If CancelRunning = True Then Exit While
                                     UpdateStatusStrg = Run_SYRINEX_Datensatz(i, MyReader("Auftrag").ToString, SourceFileName, CInt(Versand_MWST), Ziel, UpDateStatus)
-                                    AddListviewEntry(CStr(i), FileName & " für Auftrag Nr: " & MyReader("Auftrag").ToString & " " & UpdateStatusStrg)
+                                    AddListviewEntry(i, FileName & " für Auftrag Nr: " & MyReader("Auftrag").ToString & " " & UpdateStatusStrg)
                                     If UpdateStatusStrg = "DATEI verarbeitet" Then
                                         TCount += 1
                                         UpdateCounter += 1
@@ -375,11 +374,6 @@ Partial Public Class FrmMainMetro
                                         Button3.Select()
                                         If CancelRunning = True Then Exit While
                                         Verarbeite_SYRINEX_EinzelDatei = Run_SYRINEX_Datensatz(CInt(Mandant), MyReader("Auftrag").ToString, FileName, CInt(Versand_MWST), Ziel, UpDateStatus)
-                                        If Verarbeite_SYRINEX_EinzelDatei = "DATEI verarbeitet" Then
-                                        ElseIf Verarbeite_SYRINEX_EinzelDatei = "ERROR: ZipFile bereits erstellt" Then
-                                            Verarbeite_SYRINEX_EinzelDatei = Verarbeite_SYRINEX_EinzelDatei
-                                        Else
-                                        End If
                                         If KeineWeiterenDatensaetze() Then Exit While
                                         ProgressBarValue()
                                     End While
