@@ -13,15 +13,15 @@ Public Class FileCompression
             finstream As New FileStream(sourceFile, FileMode.Open, FileAccess.Read, FileShare.Read),
             zipStream As New GZipStream(fostream, CompressionMode.Compress)
          ' The GZipStream object writes to the destination file.
-         Dim readByteFromFO As Integer
-         Dim dataBytesFromFO(10000) As Byte
+         Dim bytesRead As Integer
+         Dim dataBytes(10000) As Byte
 
          ' Read the bytes from the finstream object and compress the data 
          ' to the file by passing the bytes into GZipStream object.
-         readByteFromFO = finstream.Read(dataBytesFromFO, 0, dataBytesFromFO.Length)
-         Do While (readByteFromFO)
-            zipStream.Write(dataBytesFromFO, 0, readByteFromFO)
-            readByteFromFO = finstream.Read(dataBytesFromFO, 0, dataBytesFromFO.Length)
+         bytesRead = finstream.Read(dataBytes, 0, dataBytes.Length)
+         Do While (bytesRead)
+            zipStream.Write(dataBytes, 0, bytesRead)
+            bytesRead = finstream.Read(dataBytes, 0, dataBytes.Length)
          Loop
 
          ' Close the GZipStream and streams.
@@ -37,15 +37,15 @@ Public Class FileCompression
             finstream As New FileStream(sourceFile, FileMode.Open, FileAccess.Read, FileShare.Read),
             unzipStream As New GZipStream(finstream, CompressionMode.Decompress)
          ' The GZipStream object decompresses the file.
-         Dim readByteFromFO As Integer
-         Dim dataBytesFromFO(10000) As Byte
+         Dim bytesRead As Integer
+         Dim dataBytes(10000) As Byte
 
          ' Read the bytes from the source file by using the Read method of 
          ' GZipStream and then write the read bytes to the destination file.
-         readByteFromFO = unzipStream.Read(dataBytesFromFO, 0, dataBytesFromFO.Length)
-         Do While (readByteFromFO)
-            fostream.Write(dataBytesFromFO, 0, readByteFromFO)
-            readByteFromFO = unzipStream.Read(dataBytesFromFO, 0, dataBytesFromFO.Length)
+         bytesRead = unzipStream.Read(dataBytes, 0, dataBytes.Length)
+         Do While (bytesRead)
+            fostream.Write(dataBytes, 0, bytesRead)
+            bytesRead = unzipStream.Read(dataBytes, 0, dataBytes.Length)
          Loop
 
          ' Close the GZipStream and streams.

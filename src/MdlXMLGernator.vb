@@ -30,7 +30,7 @@ Module MdlXMLGernator
         ' FormatiereZeit calls.
         Dim HeaderDateTime As String = FormatiereZeit("yyyy-MM-dd") & "T" & FormatiereZeit("HH:mm:ss")
         Dim FileNameDocument As String = TargetFileName & ".xml"
-        Dim FileNameXML As String = TargetFileName & myFileExtension
+        Dim FileNameOriginal As String = TargetFileName & myFileExtension
 
         Dim Directory1 As String = "Buchführung"
         Dim Directory2 As String = "Rechnungsausgang"
@@ -144,7 +144,7 @@ Module MdlXMLGernator
 
         Dim HeaderDateTime As String = FormatiereZeit("yyyy-MM-dd") & "T" & FormatiereZeit("HH:mm:ss")
         Dim FileNameDocument As String = TargetFileName & ".xml"
-        Dim FileNameXML As String = TargetFileName & myFileExtension
+        Dim FileNameOriginal As String = TargetFileName & myFileExtension
 
         Dim Directory1 As String = "Buchführung"
         Dim Directory2 As String = "Rechnungsausgang"
@@ -217,7 +217,7 @@ Module MdlXMLGernator
                 writer.WriteAttributeString("xsi:type", "File")
                 ' The name is a plain concatenation, so no dot is inserted between TargetFileName
                 ' and myFileExtension.
-                writer.WriteAttributeString("name", FileNameXML)
+                writer.WriteAttributeString("name", FileNameOriginal)
                 writer.WriteEndElement()    'End extension
 
                 ' The repository path is Buchführung, then Rechnungsausgang, then the year and
@@ -321,7 +321,7 @@ Module MdlXMLGernator
                 Dim Artikeln_Steuer_Netto As Double
                 Dim Artikeln_Steuer_Brutto As Double
                 Dim Artikeln_Steuer_Betrag As Double
-                Dim Steuer_Entry As String
+                Dim Warengruppe As String
                 Dim Steuer_Satz_Auswahl As Integer
                 Dim Brutto_Disabled As Boolean
                 Dim Summe_Position_Netto_active As Boolean
@@ -349,7 +349,7 @@ Module MdlXMLGernator
                 Dim Adr4 As String
 
                 Dim Connect_String As String
-                Dim sql_befehl_array As String
+                Dim strSql As String
                 Dim RecordSet As String
 
                 Dim Value As Double
@@ -361,7 +361,7 @@ Module MdlXMLGernator
                 Dim Versand_Count As Integer
 
                 Connect_String = Get_MyConnectionStrg()
-                sql_befehl_array = ""
+                strSql = ""
 
                 ServerTyp = Get_ServerTyp()
                 ' If opening the connection fails, the outer catch logs it and the function
@@ -373,11 +373,11 @@ Module MdlXMLGernator
                     ' The order id enters the statement as the number returned by Val, after the
                     ' IsNumeric check above.
                     If ServerTyp = 0 Then
-                        sql_befehl_array = "SELECT * FROM [auftrag] where ([Auftrag] IN (" & Val(AuftragsID) & "))"
+                        strSql = "SELECT * FROM [auftrag] where ([Auftrag] IN (" & Val(AuftragsID) & "))"
                     Else
-                        sql_befehl_array = "SELECT * FROM `auftrag` where (`Auftrag` IN (" & Val(AuftragsID) & "))"
+                        strSql = "SELECT * FROM `auftrag` where (`Auftrag` IN (" & Val(AuftragsID) & "))"
                     End If
-                    Dim cmd As OdbcCommand = New OdbcCommand(sql_befehl_array, Cn)
+                    Dim cmd As OdbcCommand = New OdbcCommand(strSql, Cn)
                     Dim dr As OdbcDataReader = cmd.ExecuteReader
                     ' Each order row reopens FileName from scratch. With more than one matching
                     ' row only the last row's file remains, while result is True if any row was
@@ -507,19 +507,19 @@ Module MdlXMLGernator
 
                             Try
                                 Dim Cn_pos As OdbcConnection
-                                Dim sql_sel_pos_befehl_array As String = ""
+                                Dim strSql_pos As String = ""
                                 If ServerTyp = 0 Then
                                     ' Positions are read in Pos order over a second connection
                                     ' while the order reader on Cn stays open.
-                                    sql_sel_pos_befehl_array = "SELECT * FROM [Positionen] where ([Auftrag] IN (" & Val(AuftragsID) & ")) ORDER BY [Pos]"
+                                    strSql_pos = "SELECT * FROM [Positionen] where ([Auftrag] IN (" & Val(AuftragsID) & ")) ORDER BY [Pos]"
                                 Else
-                                    sql_sel_pos_befehl_array = "SELECT * FROM `positionen` where (`Auftrag` IN (" & Val(AuftragsID) & ")) ORDER BY `Pos`"
+                                    strSql_pos = "SELECT * FROM `positionen` where (`Auftrag` IN (" & Val(AuftragsID) & ")) ORDER BY `Pos`"
                                 End If
 
                                 Cn_pos = New OdbcConnection(Connect_String)
                                 Cn_pos.Open()
                                 Try
-                                    Dim cmd_pos As OdbcCommand = New OdbcCommand(sql_sel_pos_befehl_array, Cn_pos)
+                                    Dim cmd_pos As OdbcCommand = New OdbcCommand(strSql_pos, Cn_pos)
                                     Dim dr_pos As OdbcDataReader = cmd_pos.ExecuteReader
                                     Do While dr_pos.Read()
                                         ' Positions with a non-numeric Anzahl or Preis are skipped
@@ -644,12 +644,12 @@ Module MdlXMLGernator
                                                     ' element 3 of the article info, or "keine
                                                     ' Warengruppe" when that lookup returns empty.
                                                     ' account_no is the article number itself.
-                                                    Steuer_Entry = SYRINEX_Get_Warengruppe(Artikel_Info_Array(3))
+                                                    Warengruppe = SYRINEX_Get_Warengruppe(Artikel_Info_Array(3))
 
                                                     writer.WriteStartElement("accounting_info")
                                                     writer.WriteAttributeString("account_no", dr_pos("Artikel").ToString)
-                                                    If Steuer_Entry <> "" Then
-                                                        writer.WriteAttributeString("booking_text", Steuer_Entry)
+                                                    If Warengruppe <> "" Then
+                                                        writer.WriteAttributeString("booking_text", Warengruppe)
                                                     Else
                                                         writer.WriteAttributeString("booking_text", "keine Warengruppe")
                                                     End If
@@ -745,12 +745,12 @@ Module MdlXMLGernator
                                                             Steuer_Tax(No) -= (Artikeln_Steuer_Brutto - Artikeln_Steuer_Netto)
                                                     End Select
                                                     writer.WriteEndElement()    'End price_line_amount
-                                                    Steuer_Entry = SYRINEX_Get_Warengruppe(Artikel_Info_Array(3))
+                                                    Warengruppe = SYRINEX_Get_Warengruppe(Artikel_Info_Array(3))
 
                                                     writer.WriteStartElement("accounting_info")
                                                     writer.WriteAttributeString("account_no", dr_pos("Artikel").ToString)
-                                                    If Steuer_Entry <> "" Then
-                                                        writer.WriteAttributeString("booking_text", Steuer_Entry)
+                                                    If Warengruppe <> "" Then
+                                                        writer.WriteAttributeString("booking_text", Warengruppe)
                                                     Else
                                                         writer.WriteAttributeString("booking_text", "keine Warengruppe")
                                                     End If
@@ -847,12 +847,12 @@ Module MdlXMLGernator
                                                             Steuer_Tax(No) += (Artikeln_Steuer_Brutto - Artikeln_Steuer_Netto)
                                                     End Select
                                                     writer.WriteEndElement()    'End price_line_amount
-                                                    Steuer_Entry = SYRINEX_Get_Warengruppe(Artikel_Info_Array(3))
+                                                    Warengruppe = SYRINEX_Get_Warengruppe(Artikel_Info_Array(3))
 
                                                     writer.WriteStartElement("accounting_info")
                                                     writer.WriteAttributeString("account_no", dr_pos("Artikel").ToString)
-                                                    If Steuer_Entry <> "" Then
-                                                        writer.WriteAttributeString("booking_text", Steuer_Entry)
+                                                    If Warengruppe <> "" Then
+                                                        writer.WriteAttributeString("booking_text", Warengruppe)
                                                     Else
                                                         writer.WriteAttributeString("booking_text", "keine Warengruppe")
                                                     End If
@@ -976,7 +976,6 @@ Module MdlXMLGernator
 
                                         Case 2
                                             'Netto im Preis, zzgl. MwSt
-                                            Versand_Netto(Versand_Count) = Versand_Netto(Versand_Count)
                                             Versand_Brutto(Versand_Count) = Versand_Netto(Versand_Count) * (1 + (SteuerArray(No) / 100))
                                             Versand_Steuer_Netto(Versand_Count) = Versand_Brutto(Versand_Count) - Versand_Netto(Versand_Count)
 
@@ -992,7 +991,6 @@ Module MdlXMLGernator
 
                                         Case 3
                                             'Netto im Preis, Inland Steuerfrei
-                                            Versand_Netto(Versand_Count) = Versand_Netto(Versand_Count)
                                             Versand_Brutto(Versand_Count) = Versand_Netto(Versand_Count)
                                             Versand_Steuer_Netto(Versand_Count) = 0.0
 
@@ -1008,7 +1006,6 @@ Module MdlXMLGernator
 
                                         Case 4
                                             'Netto im Preis, Außer EU Steuerfrei
-                                            Versand_Netto(Versand_Count) = Versand_Netto(Versand_Count)
                                             Versand_Brutto(Versand_Count) = Versand_Netto(Versand_Count)
                                             Versand_Steuer_Netto(Versand_Count) = 0.0
 
@@ -1024,7 +1021,6 @@ Module MdlXMLGernator
 
                                         Case 5
                                             'Netto im Preis, Steuerschuld geht auf Empfänger über
-                                            Versand_Netto(Versand_Count) = Versand_Netto(Versand_Count)
                                             Versand_Brutto(Versand_Count) = Versand_Netto(Versand_Count)
                                             Versand_Steuer_Netto(Versand_Count) = 0.0
 
@@ -1185,7 +1181,7 @@ Module MdlXMLGernator
         Dim HeaderText As String
 
         Dim Connect_String As String
-        Dim sql_befehl_array As String
+        Dim strSql As String
         Dim RecordSet As String
         Dim recZustand As String
         Dim Posname_Array() As String
@@ -1235,22 +1231,22 @@ Module MdlXMLGernator
                 Dim BuchDat As String
                 Dim ReferenceID As String
                 Dim DelivDat As String
-                Dim NettoAmount As String
+                Dim BruttoAmount As String
                 Dim Steuer_String As String
 
                 Connect_String = Get_MyConnectionStrg()
-                sql_befehl_array = ""
+                strSql = ""
 
                 ServerTyp = Get_ServerTyp()
                 Dim Cn As OdbcConnection = New OdbcConnection(Connect_String)
                 Cn.Open()
                 Try
                     If ServerTyp = 0 Then
-                        sql_befehl_array = "SELECT * FROM [auftrag] where ([Auftrag] IN (" & Val(AuftragsID) & "))"
+                        strSql = "SELECT * FROM [auftrag] where ([Auftrag] IN (" & Val(AuftragsID) & "))"
                     Else
-                        sql_befehl_array = "SELECT * FROM `auftrag` where (`Auftrag` IN (" & Val(AuftragsID) & "))"
+                        strSql = "SELECT * FROM `auftrag` where (`Auftrag` IN (" & Val(AuftragsID) & "))"
                     End If
-                    Dim cmd As OdbcCommand = New OdbcCommand(sql_befehl_array, Cn)
+                    Dim cmd As OdbcCommand = New OdbcCommand(strSql, Cn)
                     Dim dr As OdbcDataReader = cmd.ExecuteReader
                     ' As in the invoice, each order row rewrites FileName from the start, so with
                     ' several matching rows only the last one survives.
@@ -1259,9 +1255,7 @@ Module MdlXMLGernator
                         DatevMandantName = SYRINEX_Get_MandantName(dr("Mandant").ToString)
                         ' generator_info falls back to PKtName when the mandant lookup returns an
                         ' empty name.
-                        If DatevMandantName <> "" Then
-                            DatevMandantName = DatevMandantName
-                        Else
+                        If DatevMandantName = "" Then
                             DatevMandantName = PKtName
                         End If
 
@@ -1288,14 +1282,14 @@ Module MdlXMLGernator
                             Extra_Zuschlag_Netto(4) = dr("Eilzuschlag")
                         End If
 
-                        Dim Versand_Trenner As String = ""
+                        Dim BookingText As String = ""
 
                         ' For a Steuer value outside 1 to 5 nothing is loaded. All slots stay 0,
                         ' no accountsReceivableLedger is written, and the file holds only a
                         ' consolidate with amount 0.
                         Select Case dr("Steuer").ToString
                             Case "1"
-                                Versand_Trenner = "incl. MwSt"
+                                BookingText = "incl. MwSt"
 
                                 ' The position sums come back as one value per rate slot and
                                 ' replace the preallocated array. Under Steuer "1" they are taken
@@ -1330,7 +1324,7 @@ Module MdlXMLGernator
                                 Next
 
                             Case "2"
-                                Versand_Trenner = "zuzügl. MwSt"
+                                BookingText = "zuzügl. MwSt"
 
                                 ' Here the returned sums are net, and gross adds the slot's rate:
                                 ' 100.00 at 19 gives 119.00. In modes 3 to 5, which follow, gross
@@ -1356,7 +1350,7 @@ Module MdlXMLGernator
                                 Next
 
                             Case "3"
-                                Versand_Trenner = "innerhalb EU-Steuerfrei"
+                                BookingText = "innerhalb EU-Steuerfrei"
 
                                 Artikeln_Steuer_Netto = SYRINEX_Get_Postionen_from_Auftrag(AuftragsID)
                                 Artikeln_Steuer_Brutto(0) = Artikeln_Steuer_Netto(0)
@@ -1379,7 +1373,7 @@ Module MdlXMLGernator
                                 Next
 
                             Case "4"
-                                Versand_Trenner = "außerhalb EU-Steuerfrei"
+                                BookingText = "außerhalb EU-Steuerfrei"
 
                                 Artikeln_Steuer_Netto = SYRINEX_Get_Postionen_from_Auftrag(AuftragsID)
                                 Artikeln_Steuer_Brutto(0) = Artikeln_Steuer_Netto(0)
@@ -1402,7 +1396,7 @@ Module MdlXMLGernator
                                 Next
 
                             Case "5"
-                                Versand_Trenner = "ohne MwSt (Umkehr der Steuerschuld)"
+                                BookingText = "ohne MwSt (Umkehr der Steuerschuld)"
 
                                 Artikeln_Steuer_Netto = SYRINEX_Get_Postionen_from_Auftrag(AuftragsID)
                                 Artikeln_Steuer_Brutto(0) = Artikeln_Steuer_Netto(0)
@@ -1514,9 +1508,9 @@ Module MdlXMLGernator
                                 ' Slots at zero or below are skipped, so an order with a single
                                 ' rate yields a single entry.
                                 If Artikeln_Steuer_Brutto(No) > 0.0 Then
-                                    ' Despite its name, NettoAmount holds the slot's gross. Each
-                                    ' ledger entry's amount is therefore the gross for that rate.
-                                    NettoAmount = MdlMain.FormatiereBetrag(Artikeln_Steuer_Brutto(No))
+                                    ' BruttoAmount holds the slot's gross. Each ledger entry's
+                                    ' amount is therefore the gross for that rate.
+                                    BruttoAmount = MdlMain.FormatiereBetrag(Artikeln_Steuer_Brutto(No))
                                     ' Where gross equals net (tax modes 3 to 5) no tax was applied,
                                     ' and the entry states the rate 0.
                                     Steuer_String = MdlMain.FormatiereBetrag(If(Artikeln_Steuer_Brutto(No) = Artikeln_Steuer_Netto(No), 0, SteuerArray(No)))
@@ -1542,7 +1536,7 @@ Module MdlXMLGernator
                                     writer.WriteEndElement()    'End date
 
                                     writer.WriteStartElement("amount")
-                                    writer.WriteString(NettoAmount)
+                                    writer.WriteString(BruttoAmount)
                                     writer.WriteEndElement()    'End amount
 
                                     If IsNumeric(MWStKonto) Then
@@ -1600,9 +1594,9 @@ Module MdlXMLGernator
 
                                     ' bookingText states the order's tax mode, for example
                                     ' "zuzügl. MwSt" for Steuer 2.
-                                    If Versand_Trenner <> "" Then
+                                    If BookingText <> "" Then
                                         writer.WriteStartElement("bookingText")
-                                        writer.WriteString(Versand_Trenner)
+                                        writer.WriteString(BookingText)
                                         writer.WriteEndElement()    'End bookingText
                                     Else
                                         writer.WriteStartElement("bookingText")

@@ -44,8 +44,7 @@ Public Class SqlServer
             Dim instance As String = dataRow("Instance").ToString()
             Dim clustered As Boolean = CBool(dataRow("IsClustered").ToString())
             Dim local As Boolean = CBool(dataRow("IsLocal").ToString())
-            Dim si As New ServerInstance(name, server, instance, clustered, local)
-            list(count) = si
+            list(count) = New ServerInstance(name, server, instance, clustered, local)
         Next
         Return list
     End Function
