@@ -19,20 +19,20 @@ Public Module mdlDatabase
 
         Dim MyConnectionStrg As String = Get_MyConnectionStrg()
         Dim AbfrageQuery As String = ""
-        Dim Meinland As Integer = 0
+        Dim MyServerTyp As Integer = 0
         Dim myStrg As String = ""
         Dim MyType As String = ""
-        Dim MyTab As System.Data.Odbc.OdbcConnection
+        Dim MyConnection As System.Data.Odbc.OdbcConnection
 
         Try
 
-            MyTab = New OdbcConnection(MyConnectionStrg)
-            MyTab.Open()
+            MyConnection = New OdbcConnection(MyConnectionStrg)
+            MyConnection.Open()
 
             Try
 
-                Meinland = Get_ServerTyp()
-                If Meinland = 0 Then
+                MyServerTyp = Get_ServerTyp()
+                If MyServerTyp = 0 Then
                     ' MSSQL
                     AbfrageQuery = "SELECT * FROM INFORMATION_SCHEMA.COLUMNS WHERE TABLE_NAME = ?"
                 Else
@@ -44,9 +44,8 @@ Public Module mdlDatabase
 
 
                 Dim FelderName As String = ""
-                Dim MyDate As String
 
-                Dim AbfrageCmd As New OdbcCommand(AbfrageQuery, MyTab)
+                Dim AbfrageCmd As New OdbcCommand(AbfrageQuery, MyConnection)
                 ' ODBC binds parameters by position to each "?", so the name "@TableName" is
                 ' ignored. A second placeholder would need its value added in the same order.
                 AbfrageCmd.Parameters.AddWithValue("@TableName", TabellenName)
@@ -60,8 +59,7 @@ Public Module mdlDatabase
                         ' Ordinal 3 is COLUMN_NAME and ordinal 7 is DATA_TYPE, so "SELECT *" here
                         ' depends on that order for both servers.
                         FelderName = AbfrageReader(3).ToString ' Position 3 ist der Feldname
-                        MyDate = AbfrageReader(3).ToString
-                        If Meinland = 0 Then
+                        If MyServerTyp = 0 Then
                             'MSSQL
                             ' Select-Befehl aus Feldern erzeugen
                             If myStrg = "" Then
@@ -71,13 +69,13 @@ Public Module mdlDatabase
                                     ' keeps its original heading. Example: columns Id (int) and
                                     ' Created (datetime) give "[Id],
                                     ' Format([Created],'dd-MM-yyyy') as [Created]".
-                                    myStrg = myStrg & "Format([" & FelderName & "],'dd-MM-yyyy') as [" & MyDate & "]"
+                                    myStrg = myStrg & "Format([" & FelderName & "],'dd-MM-yyyy') as [" & FelderName & "]"
                                 Else
                                     myStrg = myStrg & "[" & FelderName & "]"
                                 End If
                             Else
                                 If AbfrageReader(7) = "datetime" Then
-                                    myStrg = myStrg & ", Format([" & FelderName & "],'dd-MM-yyyy') as [" & MyDate & "]"
+                                    myStrg = myStrg & ", Format([" & FelderName & "],'dd-MM-yyyy') as [" & FelderName & "]"
                                 Else
                                     myStrg = myStrg & ", [" & FelderName & "]"
                                 End If
@@ -91,13 +89,13 @@ Public Module mdlDatabase
                                     ' On MySQL only the type "date" is reformatted, while on MSSQL
                                     ' only "datetime" is. Both give day-month-four-digit-year with
                                     ' dashes.
-                                    myStrg = myStrg & "DATE_FORMAT(`" & FelderName & "`,'%d-%m-%Y') as " & MyDate
+                                    myStrg = myStrg & "DATE_FORMAT(`" & FelderName & "`,'%d-%m-%Y') as " & FelderName
                                 Else
                                     myStrg = myStrg & "`" & FelderName & "`"
                                 End If
                             Else
                                 If AbfrageReader(7) = "date" Then
-                                    myStrg = myStrg & ", DATE_FORMAT(`" & FelderName & "`,'%d-%m-%Y') as " & MyDate
+                                    myStrg = myStrg & ", DATE_FORMAT(`" & FelderName & "`,'%d-%m-%Y') as " & FelderName
                                 Else
                                     myStrg = myStrg & ", `" & FelderName & "`"
                                 End If
@@ -114,8 +112,8 @@ Public Module mdlDatabase
 
             End Try
 
-            MyTab.Close()
-            MyTab.Dispose()
+            MyConnection.Close()
+            MyConnection.Dispose()
 
         Catch ex As Exception
 
@@ -140,10 +138,10 @@ Public Module mdlDatabase
 
         ' 2018-08-18
         ' MSSQL
-        Dim strSQL As String = ""
+        Dim MyConnectionStrg As String = ""
 
         If myServer = "" Then
-            strSQL = ""
+            MyConnectionStrg = ""
         Else
 
             ' Port anhängen, wenn angegeben
@@ -152,21 +150,21 @@ Public Module mdlDatabase
             End If
             If myDatabase <> "" Then
                 If myDirekt Then
-                    strSQL = "Server=" & myServer & ";Database=" & myDatabase & ";User Id=" & myUsername & ";Password=" & myPasswort & ";"
+                    MyConnectionStrg = "Server=" & myServer & ";Database=" & myDatabase & ";User Id=" & myUsername & ";Password=" & myPasswort & ";"
                 Else
-                    strSQL = "Server=" & myServer & ";Database=" & myDatabase & ";Integrated Security=SSPI;"
+                    MyConnectionStrg = "Server=" & myServer & ";Database=" & myDatabase & ";Integrated Security=SSPI;"
                 End If
             Else
                 If myDirekt Then
-                    strSQL = "Server=" & myServer & ";User Id=" & myUsername & ";Password=" & myPasswort & ";"
+                    MyConnectionStrg = "Server=" & myServer & ";User Id=" & myUsername & ";Password=" & myPasswort & ";"
                 Else
-                    strSQL = "Server=" & myServer & ";Integrated Security=SSPI;"
+                    MyConnectionStrg = "Server=" & myServer & ";Integrated Security=SSPI;"
                 End If
 
             End If
         End If
 
-        Return strSQL
+        Return MyConnectionStrg
 
     End Function
 
@@ -229,7 +227,7 @@ Public Module mdlDatabase
         ' Basierend auf Get_InI() Benötigter Strings wird ermittelt. Wenn Strings nicht verfügbar, dann Standard Connection String
 
         Dim MyServer As String
-        Dim MyTmp As String
+        Dim MyConnectionStrg As String
 
         ' The cached string is reused only while Running is set. Otherwise every call rereads the
         ' INI and rebuilds the string.
@@ -290,18 +288,18 @@ Public Module mdlDatabase
                 ' with user and password. Any other value uses Windows authentication.
                 If Get_InI("Database", "Windowsanmeldung", "0", "") = "0" Then
                     ' Direkt MIT Anmeldung
-                    MyTmp = "Driver={SQL Server};Server=" & SyncServer & ";Database=" & SyncDatabase & ";Uid=" & SyncDatabaseUser & ";Pwd=" & SyncDatabasePasswort & ";"
+                    MyConnectionStrg = "Driver={SQL Server};Server=" & SyncServer & ";Database=" & SyncDatabase & ";Uid=" & SyncDatabaseUser & ";Pwd=" & SyncDatabasePasswort & ";"
                 Else
                     ' Direkt mit Windows Authentifezierung
-                    MyTmp = "Driver={SQL Server};Server=" & SyncServer & ";Database=" & SyncDatabase & ";Trusted_Connection=Yes;"
+                    MyConnectionStrg = "Driver={SQL Server};Server=" & SyncServer & ";Database=" & SyncDatabase & ";Trusted_Connection=Yes;"
                 End If
             Else
                 If Get_InI("Database", "Windowsanmeldung", "0", "") = "0" Then
                     ' Direkt MIT Anmeldung
-                    MyTmp = "Driver={SQL Server};Server=" & SyncServer & ";Uid=" & SyncDatabaseUser & ";Pwd=" & SyncDatabasePasswort & ";"
+                    MyConnectionStrg = "Driver={SQL Server};Server=" & SyncServer & ";Uid=" & SyncDatabaseUser & ";Pwd=" & SyncDatabasePasswort & ";"
                 Else
                     ' Direkt mit Windows Authentifezierung
-                    MyTmp = "Driver={SQL Server};Server=" & SyncServer & ";Trusted_Connection=Yes;"
+                    MyConnectionStrg = "Driver={SQL Server};Server=" & SyncServer & ";Trusted_Connection=Yes;"
                 End If
             End If
         Else
@@ -310,19 +308,19 @@ Public Module mdlDatabase
 
                 If IsNumeric(SyncDatabasePort) Then
                     'MySQL über Port - Wer unsicher ist also username und passwort leer lassen, exe muss ohnehin angepasst werden
-                    MyTmp = "Driver={MySQL ODBC 3.51 Driver};Server=" & SyncServer & ";Database=" & SyncDatabase & ";UID=" & SyncDatabaseUser & ";Password=" & SyncDatabasePasswort & ";PORT=" & SyncDatabasePort & ";Option=3"
+                    MyConnectionStrg = "Driver={MySQL ODBC 3.51 Driver};Server=" & SyncServer & ";Database=" & SyncDatabase & ";UID=" & SyncDatabaseUser & ";Password=" & SyncDatabasePasswort & ";PORT=" & SyncDatabasePort & ";Option=3"
                 Else
                     'MySQL ohne Port  - Wer unsicher ist also username und passwort leer lassen, exe muss ohnehin angepasst werden
-                    MyTmp = "Driver={MySQL ODBC 3.51 Driver};Server=" & SyncServer & ";Database=" & SyncDatabase & ";UID=" & SyncDatabaseUser & ";Password=" & SyncDatabasePasswort & ";Option=3;"
+                    MyConnectionStrg = "Driver={MySQL ODBC 3.51 Driver};Server=" & SyncServer & ";Database=" & SyncDatabase & ";UID=" & SyncDatabaseUser & ";Password=" & SyncDatabasePasswort & ";Option=3;"
                 End If
             End If
         End If
 
         ' Connection String zurückgeben.
-        Get_MyConnectionStrg = MyTmp
+        Get_MyConnectionStrg = MyConnectionStrg
 
         ' Connection String zwischenspeichern.
-        RunningSQLStrg = MyTmp
+        RunningSQLStrg = MyConnectionStrg
         ' String and server type are cached together, so RunningServerTyp always belongs to
         ' RunningSQLStrg.
         RunningServerTyp = SyncServerTyp
@@ -373,8 +371,6 @@ Public Module mdlDatabase
             Catch ex As Exception
 
             End Try
-
-            SQLStrg = SQLStrg
 
         Catch ex As Exception
             ' ODBC

@@ -42,7 +42,6 @@ Module mdlafs
         MyArray(MyCount) = MyValue
         MyCount = MyCount + 1
 
-        MyValue = myText
         Do While InStr(MyValue, "{") > 0 And InStr(MyValue, "}") > 0
             Dim P1 As Integer = InStr(MyValue, "{")
             Dim P2 As Integer = InStr(MyValue, "}")
@@ -174,10 +173,9 @@ Module mdlafs
 
             If MyStrg <> "" Then
                 Try
-                    Dim FILE_NAME1 As String = IniFileName
                     ' The writer opens in append mode and creates a missing file, so calling this
                     ' twice writes the block twice.
-                    Dim objWriter1 As New System.IO.StreamWriter(FILE_NAME1, True, MyEncoder1)
+                    Dim objWriter1 As New System.IO.StreamWriter(IniFileName, True, MyEncoder1)
                     objWriter1.Write(MyStrg)
                     objWriter1.Close()
                     Back = True
@@ -266,25 +264,25 @@ Module mdlafs
     ''' directories, Beraternummer and Client must be numeric, and Clientname must be non-empty. All
     ''' problems are collected so one message lists them together.
     ''' </summary>
-    Public Function Check_Mandant(ByVal MyValue As String, ByVal BeQuiet As Boolean) As Boolean
+    Public Function Check_Mandant(ByVal Mandant As String, ByVal BeQuiet As Boolean) As Boolean
         Dim MyDir As String
         Dim MyError As String = ""
 
-        MyDir = Get_InI("MandantSettings" & MyValue, "Source", "", "")
+        MyDir = Get_InI("MandantSettings" & Mandant, "Source", "", "")
         ' A missing key reads as "", which fails both DirectoryExists and IsNumeric, so absent
         ' settings count as errors.
         If My.Computer.FileSystem.DirectoryExists(MyDir) = False Then MyError = MyError & vbNewLine & "Quell Verzeichnis wurde nicht gefunden"
 
-        MyDir = Get_InI("MandantSettings" & MyValue, "Target", "", "")
+        MyDir = Get_InI("MandantSettings" & Mandant, "Target", "", "")
         If My.Computer.FileSystem.DirectoryExists(MyDir) = False Then MyError = MyError & vbNewLine & "Ziel Verzeichnis wurde nicht gefunden"
 
-        MyDir = Get_InI("MandantSettings" & MyValue, "Beraternummer", "", "")
+        MyDir = Get_InI("MandantSettings" & Mandant, "Beraternummer", "", "")
         If IsNumeric(MyDir) = False Then MyError = MyError & vbNewLine & "Beraternummer ist fehlerhaft"
 
-        MyDir = Get_InI("MandantSettings" & MyValue, "Client", "", "")
+        MyDir = Get_InI("MandantSettings" & Mandant, "Client", "", "")
         If IsNumeric(MyDir) = False Then MyError = MyError & vbNewLine & "Client ist fehlerhaft"
 
-        MyDir = Get_InI("MandantSettings" & MyValue, "Clientname", "", "")
+        MyDir = Get_InI("MandantSettings" & Mandant, "Clientname", "", "")
         If MyDir = "" Then MyError = MyError & vbNewLine & "Clientname ist fehlerhaft"
 
         If MyError <> "" Then
@@ -450,19 +448,19 @@ Module mdlafs
         ' above uses.
         Dim MyEncoder1 As Encoding = System.Text.Encoding.GetEncoding(1252)
         Dim MyStrg As String = ""
-        Dim MyViel As Boolean = False
+        Dim isDeleted As Boolean = False
 
         If IsNumeric(Mandant) Then
             MyStrg = SYRINEX_Get_SYRINEX_Settings(Mandant)
             ' Deleting first and then opening in append mode leaves exactly the new text in the
             ' file. Empty settings give an empty file and still return True.
             If File_Exist(IniFileSYRINEX) Then
-                MyViel = File_Delete(IniFileSYRINEX)
+                isDeleted = File_Delete(IniFileSYRINEX)
             Else
-                MyViel = True
+                isDeleted = True
             End If
 
-            If MyViel = True Then
+            If isDeleted = True Then
                 Try
                     Dim objWriter1 As New System.IO.StreamWriter(IniFileSYRINEX, True, MyEncoder1)
                     objWriter1.Write(MyStrg)
@@ -478,23 +476,23 @@ Module mdlafs
         Return Back
     End Function
     ''' <summary>
-    ''' Returns the Bezeichnung of order kind DefaultValue, or "" when the value is not numeric, no
+    ''' Returns the Bezeichnung of order kind Art, or "" when the value is not numeric, no
     ''' row matches or the query fails. With several matching rows the last one read wins.
     ''' </summary>
-    Public Function SYRINEX_Get_AutragArten(ByVal DefaultValue As String) As String
+    Public Function SYRINEX_Get_AutragArten(ByVal Art As String) As String
         Dim Connect_Target As OdbcConnection
         Dim conStrg As String = Get_MyConnectionStrg()
         Dim strSql As String = ""
         Dim Back As String = ""
 
         If Get_ServerTyp() = 0 Then
-            strSql = "SELECT * FROM [Auftrag_Art] WHERE ([Art] IN (" & DefaultValue & "))"
+            strSql = "SELECT * FROM [Auftrag_Art] WHERE ([Art] IN (" & Art & "))"
         Else
-            strSql = "SELECT * FROM `auftrag_art` WHERE (`Art` IN (" & DefaultValue & "))"
+            strSql = "SELECT * FROM `auftrag_art` WHERE (`Art` IN (" & Art & "))"
         End If
 
         ' The query text is built above but is only sent for a numeric value.
-        If IsNumeric(DefaultValue) Then
+        If IsNumeric(Art) Then
             Try
                 Connect_Target = New OdbcConnection(conStrg)
                 Connect_Target.Open()
@@ -1462,10 +1460,6 @@ Module mdlafs
                                         End Select
                                 End Select
                                 MyAmount = (TargetDataReader("Anzahl") * TargetDataReader("Preis"))
-                                Back(0) = Back(0)
-                                Back(1) = Back(1)
-                                Back(2) = Back(2)
-                                Back(0) = Back(0)
                             End If
                         End If
                     End While
@@ -1497,8 +1491,8 @@ Module mdlafs
 
         Dim MyResult As String
         Dim myMonat As String = ""
+        Dim myTag As String = ""
         Dim myJahr As String = ""
-        Dim myText As String = ""
 
         Try
             myFormat = myFormat.ToUpper
@@ -1514,16 +1508,16 @@ Module mdlafs
             Dim MyDateArray() As String
             Dim Back As Boolean = True
             MyDateArray = Split(myValue, "-", , CompareMethod.Binary)
-            myText = MyDateArray(0)
+            myJahr = MyDateArray(0)
             myMonat = MyDateArray(1)
-            myJahr = MyDateArray(2)
+            myTag = MyDateArray(2)
 
             ' Monat vertauschen
             MyResult = Replace(myFormat, "MM", myMonat)
             ' Tag vertauschen
-            MyResult = Replace(MyResult, "DD", myText)
+            MyResult = Replace(MyResult, "DD", myJahr)
             ' Jahr vertauschen
-            MyResult = Replace(MyResult, "YYYY", myJahr)
+            MyResult = Replace(MyResult, "YYYY", myTag)
             MyResult = myValue
         Catch ex As Exception
             Dim myStack As New Diagnostics.StackTrace(True)
