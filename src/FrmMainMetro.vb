@@ -1,5 +1,3 @@
-Imports BrineBex.Classes
-Imports BrineBex.MetroForm.Mandanten
 Imports Ionic.Zip
 Imports MetroFramework
 Imports System.Data.SqlClient
@@ -13,7 +11,6 @@ Imports System.Data.OleDb
 Imports Microsoft.Win32
 Imports System.Net.Mail
 Imports System.Drawing.Printing
-Imports BrineBex.MetroForm
 Imports MetroFramework.Components
 Imports FontAwesome.Sharp
 
@@ -25,10 +22,6 @@ Partial Public Class FrmMainMetro
     Private components As System.ComponentModel.IContainer
 
     Friend WithEvents MetroLabel11 As MetroFramework.Controls.MetroLabel
-    ''' <summary>
-    ''' This field is typed only by its short name, so it resolves through the Imports at the top of
-    ''' the file, and removing one of them can break the lookup.
-    ''' </summary>
     Friend WithEvents ListViewExtended1 As ListViewExtended
 
     ''' <summary>
